@@ -146,14 +146,14 @@ Partial Public Class FRM__HELP
             ' The node Name holds the full path. With no selection the exception is swallowed and
             ' nothing opens.
             If File.Exists(trPDF.SelectedNode.Name) Then
-                SOLNONEXProcessStart(trPDF.SelectedNode.Name, "")
+                NTSProcessStart(trPDF.SelectedNode.Name, "")
             End If
         Catch ex As Exception
         End Try
     End Sub
 
     Public Overridable Sub cmdSfogliaPdf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSfogliaPdf.Click
-        Dim dlgPdf As New SOLNONEXOpenFileDialog
+        Dim dlgPdf As New NTSOpenFileDialog
         Dim dirPdf As String = ""
         Try
             dlgPdf.Filter = "PDF|*.pdf"

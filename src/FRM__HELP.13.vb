@@ -195,7 +195,7 @@ Partial Public Class FRM__HELP
 
             Dim oEvent As CLE__EVNT = Nothing
 
-            fq = SOLNONEXNewFormModal("FRM__HELO")
+            fq = NTSNewFormModal("FRM__HELO")
             cldp = New CLE__CLDP
             ' Cleared first, so text is pasted only when the dialog sets bPar1 and fills strPar1.
             cldp.bPar1 = False
@@ -218,7 +218,7 @@ Partial Public Class FRM__HELP
         End Try
     End Sub
 
-    Public Overridable Sub cmdEditorSOLNONEX_Click(sender As System.Object, e As System.EventArgs) Handles cmdEditorSOLNONEX.Click
+    Public Overridable Sub cmdEditorNTS_Click(sender As System.Object, e As System.EventArgs) Handles cmdEditorNTS.Click
         Dim strPath As String
 
         Try
@@ -226,7 +226,7 @@ Partial Public Class FRM__HELP
             If System.IO.File.Exists("\\helpeditor.example\Utenti\redattore\guida\HelpEditor.exe") Then
                 ' The path and both arguments are quoted because they may contain spaces.
                 strPath = """\\helpeditor.example\Utenti\redattore\guida\HelpEditor.exe"""
-                SOLNONEXProcessStart(strPath, """/vers=" & strBusVer & """ ""/page=" & strLastHTM & """")
+                NTSProcessStart(strPath, """/vers=" & strBusVer & """ ""/page=" & strLastHTM & """")
             End If
         Catch ex As Exception
 

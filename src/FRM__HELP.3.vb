@@ -11,82 +11,82 @@ Partial Public Class FRM__HELP
    Public Overridable Sub InitializeComponent()
       Me.components = New System.ComponentModel.Container
       Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FRM__HELP))
-      Me.pnTop = New SytaVan.SOLNONEXPanel
-      Me.cmdEditorSOLNONEX = New SytaVan.SOLNONEXButton
+      Me.pnTop = New SytaVan.NTSPanel
+      Me.cmdEditorNTS = New SytaVan.NTSButton
       Me.lbAvviso = New System.Windows.Forms.Label
-      Me.cbTipo = New SytaVan.SOLNONEXComboBox
-      Me.cmdFind = New SytaVan.SOLNONEXButton
-      Me.cmdAppunti = New SytaVan.SOLNONEXButton
-      Me.cmdShowHideSummary = New SytaVan.SOLNONEXButton
-      Me.cmdPrintArgomento = New SytaVan.SOLNONEXButton
-      Me.cmdPrint = New SytaVan.SOLNONEXButton
-      Me.cmdHome = New SytaVan.SOLNONEXButton
-      Me.cmdSuc = New SytaVan.SOLNONEXButton
-      Me.cmdPrec = New SytaVan.SOLNONEXButton
-      Me.tsHelp = New SytaVan.SOLNONEXTabControl
-      Me.TabPageFile0 = New SytaVan.SOLNONEXTabPage
-      Me.pnContenutoDown = New SytaVan.SOLNONEXPanel
-      Me.cmdOpenPdf = New SytaVan.SOLNONEXButton
-      Me.cmdRimuoviPDF = New SytaVan.SOLNONEXButton
-      Me.cmdSfogliaPdf = New SytaVan.SOLNONEXButton
-      Me.trPDF = New SytaVan.SOLNONEXTreeView
-      Me.TabPage0 = New SytaVan.SOLNONEXTabPage
-      Me.pnContenuto = New SytaVan.SOLNONEXPanel
-      Me.pnContenutoUp = New SytaVan.SOLNONEXPanel
-      Me.trContenuto = New SytaVan.SOLNONEXTreeView
+      Me.cbTipo = New SytaVan.NTSComboBox
+      Me.cmdFind = New SytaVan.NTSButton
+      Me.cmdAppunti = New SytaVan.NTSButton
+      Me.cmdShowHideSummary = New SytaVan.NTSButton
+      Me.cmdPrintArgomento = New SytaVan.NTSButton
+      Me.cmdPrint = New SytaVan.NTSButton
+      Me.cmdHome = New SytaVan.NTSButton
+      Me.cmdSuc = New SytaVan.NTSButton
+      Me.cmdPrec = New SytaVan.NTSButton
+      Me.tsHelp = New SytaVan.NTSTabControl
+      Me.TabPageFile0 = New SytaVan.NTSTabPage
+      Me.pnContenutoDown = New SytaVan.NTSPanel
+      Me.cmdOpenPdf = New SytaVan.NTSButton
+      Me.cmdRimuoviPDF = New SytaVan.NTSButton
+      Me.cmdSfogliaPdf = New SytaVan.NTSButton
+      Me.trPDF = New SytaVan.NTSTreeView
+      Me.TabPage0 = New SytaVan.NTSTabPage
+      Me.pnContenuto = New SytaVan.NTSPanel
+      Me.pnContenutoUp = New SytaVan.NTSPanel
+      Me.trContenuto = New SytaVan.NTSTreeView
       Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
-      Me.cmdComprimi = New SytaVan.SOLNONEXButton
-      Me.TabPage2 = New SytaVan.SOLNONEXTabPage
-      Me.pnCerca = New SytaVan.SOLNONEXPanel
-      Me.lsbProposta = New SytaVan.SOLNONEXListBox
-      Me.cmdCerca = New SytaVan.SOLNONEXButton
-      Me.ckTitoli = New SytaVan.SOLNONEXCheckBox
-      Me.edTrova = New SytaVan.SOLNONEXTextBoxStr
-      Me.liTrova = New SytaVan.SOLNONEXListBox
-      Me.TabPage1 = New SytaVan.SOLNONEXTabPage
-      Me.pnCronologia = New SytaVan.SOLNONEXPanel
-      Me.cmdCancellaCronologia = New SytaVan.SOLNONEXButton
-      Me.trCronologia = New SytaVan.SOLNONEXTreeView
-      Me.cmdComprimiCronologia = New SytaVan.SOLNONEXButton
-      Me.tsView = New SytaVan.SOLNONEXTabControl
-      Me.TabPageView0 = New SytaVan.SOLNONEXTabPage
-      Me.pnWebFill = New SytaVan.SOLNONEXPanel
-      Me.WebBrows = New SytaVan.SOLNONEXWebBrowser
-      Me.TabPageView1 = New SytaVan.SOLNONEXTabPage
-      Me.pnAggURL = New SytaVan.SOLNONEXPanel
-      Me.WebBrowsAgg = New SytaVan.SOLNONEXWebBrowser
-      Me.cmdDelURL = New SytaVan.SOLNONEXButton
-      Me.pnEdit = New SytaVan.SOLNONEXPanel
+      Me.cmdComprimi = New SytaVan.NTSButton
+      Me.TabPage2 = New SytaVan.NTSTabPage
+      Me.pnCerca = New SytaVan.NTSPanel
+      Me.lsbProposta = New SytaVan.NTSListBox
+      Me.cmdCerca = New SytaVan.NTSButton
+      Me.ckTitoli = New SytaVan.NTSCheckBox
+      Me.edTrova = New SytaVan.NTSTextBoxStr
+      Me.liTrova = New SytaVan.NTSListBox
+      Me.TabPage1 = New SytaVan.NTSTabPage
+      Me.pnCronologia = New SytaVan.NTSPanel
+      Me.cmdCancellaCronologia = New SytaVan.NTSButton
+      Me.trCronologia = New SytaVan.NTSTreeView
+      Me.cmdComprimiCronologia = New SytaVan.NTSButton
+      Me.tsView = New SytaVan.NTSTabControl
+      Me.TabPageView0 = New SytaVan.NTSTabPage
+      Me.pnWebFill = New SytaVan.NTSPanel
+      Me.WebBrows = New SytaVan.NTSWebBrowser
+      Me.TabPageView1 = New SytaVan.NTSTabPage
+      Me.pnAggURL = New SytaVan.NTSPanel
+      Me.WebBrowsAgg = New SytaVan.NTSWebBrowser
+      Me.cmdDelURL = New SytaVan.NTSButton
+      Me.pnEdit = New SytaVan.NTSPanel
       Me.lbPage = New System.Windows.Forms.Label
-      Me.cmdBookmark = New SytaVan.SOLNONEXButton
-      Me.ckItalic = New SytaVan.SOLNONEXCheckBox
-      Me.ckUnderline = New SytaVan.SOLNONEXCheckBox
-      Me.ckBold = New SytaVan.SOLNONEXCheckBox
-      Me.cmdConfig = New SytaVan.SOLNONEXButton
-      Me.cmdRecuperaHTML = New SytaVan.SOLNONEXButton
-      Me.cmdEditor = New SytaVan.SOLNONEXButton
-      Me.cbFontDim = New SytaVan.SOLNONEXComboBox
-      Me.cbFont = New SytaVan.SOLNONEXComboBox
-      Me.cmdInsTabe = New SytaVan.SOLNONEXButton
-      Me.cmdListaNum = New SytaVan.SOLNONEXButton
-      Me.cmdAcapo = New SytaVan.SOLNONEXButton
-      Me.cmdLista = New SytaVan.SOLNONEXButton
-      Me.cmdControlli = New SytaVan.SOLNONEXButton
-      Me.cmdImage = New SytaVan.SOLNONEXButton
-      Me.cmdEndEdit = New SytaVan.SOLNONEXButton
-      Me.cmdLink = New SytaVan.SOLNONEXButton
-      Me.cmdAnnulla = New SytaVan.SOLNONEXButton
-      Me.cmdSave = New SytaVan.SOLNONEXButton
-      Me.SolnonexSplitter1 = New SytaVan.SOLNONEXSplitter
+      Me.cmdBookmark = New SytaVan.NTSButton
+      Me.ckItalic = New SytaVan.NTSCheckBox
+      Me.ckUnderline = New SytaVan.NTSCheckBox
+      Me.ckBold = New SytaVan.NTSCheckBox
+      Me.cmdConfig = New SytaVan.NTSButton
+      Me.cmdRecuperaHTML = New SytaVan.NTSButton
+      Me.cmdEditor = New SytaVan.NTSButton
+      Me.cbFontDim = New SytaVan.NTSComboBox
+      Me.cbFont = New SytaVan.NTSComboBox
+      Me.cmdInsTabe = New SytaVan.NTSButton
+      Me.cmdListaNum = New SytaVan.NTSButton
+      Me.cmdAcapo = New SytaVan.NTSButton
+      Me.cmdLista = New SytaVan.NTSButton
+      Me.cmdControlli = New SytaVan.NTSButton
+      Me.cmdImage = New SytaVan.NTSButton
+      Me.cmdEndEdit = New SytaVan.NTSButton
+      Me.cmdLink = New SytaVan.NTSButton
+      Me.cmdAnnulla = New SytaVan.NTSButton
+      Me.cmdSave = New SytaVan.NTSButton
+      Me.NtsSplitter1 = New SytaVan.NTSSplitter
       Me.tmTimer = New System.Windows.Forms.Timer(Me.components)
-      Me.pnLeft = New SytaVan.SOLNONEXPanel
-      Me.pnRight = New SytaVan.SOLNONEXPanel
-      Me.tsAppunti = New SytaVan.SOLNONEXTabControl
-      Me.TabPageAppunti0 = New SytaVan.SOLNONEXTabPage
-      Me.pnAppunti = New SytaVan.SOLNONEXPanel
-      Me.edAppunti = New SytaVan.SOLNONEXMemoBox
-      Me.SolnonexSplitter3 = New SytaVan.SOLNONEXSplitter
-      Me.pnFill = New SytaVan.SOLNONEXPanel
+      Me.pnLeft = New SytaVan.NTSPanel
+      Me.pnRight = New SytaVan.NTSPanel
+      Me.tsAppunti = New SytaVan.NTSTabControl
+      Me.TabPageAppunti0 = New SytaVan.NTSTabPage
+      Me.pnAppunti = New SytaVan.NTSPanel
+      Me.edAppunti = New SytaVan.NTSMemoBox
+      Me.NtsSplitter3 = New SytaVan.NTSSplitter
+      Me.pnFill = New SytaVan.NTSPanel
       Me.lbFindInPage = New System.Windows.Forms.Label
       CType(Me.dttSmartArt, System.ComponentModel.ISupportInitialize).BeginInit()
       CType(Me.pnTop, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -161,7 +161,7 @@ Partial Public Class FRM__HELP
       Me.pnTop.Appearance.BackColor = System.Drawing.Color.Transparent
       Me.pnTop.Appearance.Options.UseBackColor = True
       Me.pnTop.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-      Me.pnTop.Controls.Add(Me.cmdEditorSOLNONEX)
+      Me.pnTop.Controls.Add(Me.cmdEditorNTS)
       Me.pnTop.Controls.Add(Me.lbAvviso)
       Me.pnTop.Controls.Add(Me.cbTipo)
       Me.pnTop.Controls.Add(Me.cmdFind)
@@ -176,22 +176,22 @@ Partial Public Class FRM__HELP
       Me.pnTop.Dock = System.Windows.Forms.DockStyle.Top
       Me.pnTop.Location = New System.Drawing.Point(0, 0)
       Me.pnTop.Name = "pnTop"
-      Me.pnTop.SOLNONEXActiveTrasparency = True
+      Me.pnTop.NTSActiveTrasparency = True
       Me.pnTop.Size = New System.Drawing.Size(896, 37)
       Me.pnTop.TabIndex = 2
       '
-      'cmdEditorSOLNONEX
+      'cmdEditorNTS
       '
-      Me.cmdEditorSOLNONEX.Image = CType(resources.GetObject("cmdEditorSOLNONEX.Image"), System.Drawing.Image)
-      Me.cmdEditorSOLNONEX.ImageText = ""
-      Me.cmdEditorSOLNONEX.Location = New System.Drawing.Point(330, 1)
-      Me.cmdEditorSOLNONEX.Name = "cmdEditorSOLNONEX"
-      Me.cmdEditorSOLNONEX.SOLNONEXContextMenu = Nothing
-      Me.cmdEditorSOLNONEX.Size = New System.Drawing.Size(84, 35)
-      Me.cmdEditorSOLNONEX.TabIndex = 18
-      Me.cmdEditorSOLNONEX.TabStop = False
-      Me.cmdEditorSOLNONEX.Text = "Edit"
-      Me.cmdEditorSOLNONEX.Visible = False
+      Me.cmdEditorNTS.Image = CType(resources.GetObject("cmdEditorSOLNONEX.Image"), System.Drawing.Image)
+      Me.cmdEditorNTS.ImageText = ""
+      Me.cmdEditorNTS.Location = New System.Drawing.Point(330, 1)
+      Me.cmdEditorNTS.Name = "cmdEditorSOLNONEX"
+      Me.cmdEditorNTS.NTSContextMenu = Nothing
+      Me.cmdEditorNTS.Size = New System.Drawing.Size(84, 35)
+      Me.cmdEditorNTS.TabIndex = 18
+      Me.cmdEditorNTS.TabStop = False
+      Me.cmdEditorNTS.Text = "Edit"
+      Me.cmdEditorNTS.Visible = False
       '
       'lbAvviso
       '
@@ -212,7 +212,7 @@ Partial Public Class FRM__HELP
       Me.cbTipo.DisplayMember = ""
       Me.cbTipo.Location = New System.Drawing.Point(801, 9)
       Me.cbTipo.Name = "cbTipo"
-      Me.cbTipo.SOLNONEXDbField = ""
+      Me.cbTipo.NTSDbField = ""
       Me.cbTipo.Properties.AutoHeight = False
       Me.cbTipo.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
       Me.cbTipo.Properties.DropDownRows = 30
@@ -228,7 +228,7 @@ Partial Public Class FRM__HELP
       Me.cmdFind.ImageText = ""
       Me.cmdFind.Location = New System.Drawing.Point(117, 1)
       Me.cmdFind.Name = "cmdFind"
-      Me.cmdFind.SOLNONEXContextMenu = Nothing
+      Me.cmdFind.NTSContextMenu = Nothing
       Me.cmdFind.Size = New System.Drawing.Size(35, 35)
       Me.cmdFind.TabIndex = 4
       Me.cmdFind.TabStop = False
@@ -240,7 +240,7 @@ Partial Public Class FRM__HELP
       Me.cmdAppunti.ImageText = ""
       Me.cmdAppunti.Location = New System.Drawing.Point(269, 1)
       Me.cmdAppunti.Name = "cmdAppunti"
-      Me.cmdAppunti.SOLNONEXContextMenu = Nothing
+      Me.cmdAppunti.NTSContextMenu = Nothing
       Me.cmdAppunti.Size = New System.Drawing.Size(35, 35)
       Me.cmdAppunti.TabIndex = 4
       Me.cmdAppunti.TabStop = False
@@ -252,7 +252,7 @@ Partial Public Class FRM__HELP
       Me.cmdShowHideSummary.ImageText = ""
       Me.cmdShowHideSummary.Location = New System.Drawing.Point(231, 1)
       Me.cmdShowHideSummary.Name = "cmdShowHideSummary"
-      Me.cmdShowHideSummary.SOLNONEXContextMenu = Nothing
+      Me.cmdShowHideSummary.NTSContextMenu = Nothing
       Me.cmdShowHideSummary.Size = New System.Drawing.Size(35, 35)
       Me.cmdShowHideSummary.TabIndex = 4
       Me.cmdShowHideSummary.TabStop = False
@@ -264,7 +264,7 @@ Partial Public Class FRM__HELP
       Me.cmdPrintArgomento.ImageText = ""
       Me.cmdPrintArgomento.Location = New System.Drawing.Point(193, 1)
       Me.cmdPrintArgomento.Name = "cmdPrintArgomento"
-      Me.cmdPrintArgomento.SOLNONEXContextMenu = Nothing
+      Me.cmdPrintArgomento.NTSContextMenu = Nothing
       Me.cmdPrintArgomento.Size = New System.Drawing.Size(35, 35)
       Me.cmdPrintArgomento.TabIndex = 4
       Me.cmdPrintArgomento.TabStop = False
@@ -277,7 +277,7 @@ Partial Public Class FRM__HELP
       Me.cmdPrint.ImageText = ""
       Me.cmdPrint.Location = New System.Drawing.Point(155, 1)
       Me.cmdPrint.Name = "cmdPrint"
-      Me.cmdPrint.SOLNONEXContextMenu = Nothing
+      Me.cmdPrint.NTSContextMenu = Nothing
       Me.cmdPrint.Size = New System.Drawing.Size(35, 35)
       Me.cmdPrint.TabIndex = 4
       Me.cmdPrint.TabStop = False
@@ -289,7 +289,7 @@ Partial Public Class FRM__HELP
       Me.cmdHome.ImageText = ""
       Me.cmdHome.Location = New System.Drawing.Point(3, 1)
       Me.cmdHome.Name = "cmdHome"
-      Me.cmdHome.SOLNONEXContextMenu = Nothing
+      Me.cmdHome.NTSContextMenu = Nothing
       Me.cmdHome.Size = New System.Drawing.Size(35, 35)
       Me.cmdHome.TabIndex = 2
       Me.cmdHome.TabStop = False
@@ -301,7 +301,7 @@ Partial Public Class FRM__HELP
       Me.cmdSuc.ImageText = ""
       Me.cmdSuc.Location = New System.Drawing.Point(79, 1)
       Me.cmdSuc.Name = "cmdSuc"
-      Me.cmdSuc.SOLNONEXContextMenu = Nothing
+      Me.cmdSuc.NTSContextMenu = Nothing
       Me.cmdSuc.Size = New System.Drawing.Size(35, 35)
       Me.cmdSuc.TabIndex = 1
       Me.cmdSuc.TabStop = False
@@ -313,7 +313,7 @@ Partial Public Class FRM__HELP
       Me.cmdPrec.ImageText = ""
       Me.cmdPrec.Location = New System.Drawing.Point(41, 1)
       Me.cmdPrec.Name = "cmdPrec"
-      Me.cmdPrec.SOLNONEXContextMenu = Nothing
+      Me.cmdPrec.NTSContextMenu = Nothing
       Me.cmdPrec.Size = New System.Drawing.Size(35, 35)
       Me.cmdPrec.TabIndex = 0
       Me.cmdPrec.TabStop = False
@@ -353,7 +353,7 @@ Partial Public Class FRM__HELP
       Me.pnContenutoDown.Dock = System.Windows.Forms.DockStyle.Fill
       Me.pnContenutoDown.Location = New System.Drawing.Point(0, 0)
       Me.pnContenutoDown.Name = "pnContenutoDown"
-      Me.pnContenutoDown.SOLNONEXActiveTrasparency = True
+      Me.pnContenutoDown.NTSActiveTrasparency = True
       Me.pnContenutoDown.Size = New System.Drawing.Size(215, 376)
       Me.pnContenutoDown.TabIndex = 3
       Me.pnContenutoDown.Text = "SolnonexPanel2"
@@ -365,7 +365,7 @@ Partial Public Class FRM__HELP
       Me.cmdOpenPdf.ImageText = ""
       Me.cmdOpenPdf.Location = New System.Drawing.Point(92, 3)
       Me.cmdOpenPdf.Name = "cmdOpenPdf"
-      Me.cmdOpenPdf.SOLNONEXContextMenu = Nothing
+      Me.cmdOpenPdf.NTSContextMenu = Nothing
       Me.cmdOpenPdf.Size = New System.Drawing.Size(36, 24)
       Me.cmdOpenPdf.TabIndex = 3
       Me.cmdOpenPdf.TabStop = False
@@ -378,7 +378,7 @@ Partial Public Class FRM__HELP
       Me.cmdRimuoviPDF.ImageText = ""
       Me.cmdRimuoviPDF.Location = New System.Drawing.Point(176, 3)
       Me.cmdRimuoviPDF.Name = "cmdRimuoviPDF"
-      Me.cmdRimuoviPDF.SOLNONEXContextMenu = Nothing
+      Me.cmdRimuoviPDF.NTSContextMenu = Nothing
       Me.cmdRimuoviPDF.Size = New System.Drawing.Size(36, 24)
       Me.cmdRimuoviPDF.TabIndex = 2
       Me.cmdRimuoviPDF.TabStop = False
@@ -391,7 +391,7 @@ Partial Public Class FRM__HELP
       Me.cmdSfogliaPdf.ImageText = ""
       Me.cmdSfogliaPdf.Location = New System.Drawing.Point(134, 3)
       Me.cmdSfogliaPdf.Name = "cmdSfogliaPdf"
-      Me.cmdSfogliaPdf.SOLNONEXContextMenu = Nothing
+      Me.cmdSfogliaPdf.NTSContextMenu = Nothing
       Me.cmdSfogliaPdf.Size = New System.Drawing.Size(36, 24)
       Me.cmdSfogliaPdf.TabIndex = 2
       Me.cmdSfogliaPdf.TabStop = False
@@ -434,7 +434,7 @@ Partial Public Class FRM__HELP
       Me.pnContenuto.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnContenuto.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnContenuto.Name = "pnContenuto"
-      Me.pnContenuto.SOLNONEXActiveTrasparency = True
+      Me.pnContenuto.NTSActiveTrasparency = True
       Me.pnContenuto.Size = New System.Drawing.Size(209, 370)
       Me.pnContenuto.TabIndex = 0
       Me.pnContenuto.Text = "SolnonexPanel1"
@@ -453,7 +453,7 @@ Partial Public Class FRM__HELP
       Me.pnContenutoUp.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnContenutoUp.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnContenutoUp.Name = "pnContenutoUp"
-      Me.pnContenutoUp.SOLNONEXActiveTrasparency = True
+      Me.pnContenutoUp.NTSActiveTrasparency = True
       Me.pnContenutoUp.Size = New System.Drawing.Size(209, 370)
       Me.pnContenutoUp.TabIndex = 3
       Me.pnContenutoUp.Text = "SolnonexPanel2"
@@ -484,7 +484,7 @@ Partial Public Class FRM__HELP
       Me.cmdComprimi.ImageText = ""
       Me.cmdComprimi.Location = New System.Drawing.Point(107, 339)
       Me.cmdComprimi.Name = "cmdComprimi"
-      Me.cmdComprimi.SOLNONEXContextMenu = Nothing
+      Me.cmdComprimi.NTSContextMenu = Nothing
       Me.cmdComprimi.Size = New System.Drawing.Size(99, 24)
       Me.cmdComprimi.TabIndex = 2
       Me.cmdComprimi.TabStop = False
@@ -517,7 +517,7 @@ Partial Public Class FRM__HELP
       Me.pnCerca.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnCerca.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnCerca.Name = "pnCerca"
-      Me.pnCerca.SOLNONEXActiveTrasparency = True
+      Me.pnCerca.NTSActiveTrasparency = True
       Me.pnCerca.Size = New System.Drawing.Size(209, 370)
       Me.pnCerca.TabIndex = 1
       Me.pnCerca.Text = "SolnonexPanel1"
@@ -528,7 +528,7 @@ Partial Public Class FRM__HELP
       Me.lsbProposta.ItemHeight = 14
       Me.lsbProposta.Location = New System.Drawing.Point(12, 24)
       Me.lsbProposta.Name = "lsbProposta"
-      Me.lsbProposta.SOLNONEXDbField = ""
+      Me.lsbProposta.NTSDbField = ""
       Me.lsbProposta.ShowToolTips = False
       Me.lsbProposta.Size = New System.Drawing.Size(194, 110)
       Me.lsbProposta.TabIndex = 33
@@ -540,7 +540,7 @@ Partial Public Class FRM__HELP
       Me.cmdCerca.ImageText = ""
       Me.cmdCerca.Location = New System.Drawing.Point(163, 5)
       Me.cmdCerca.Name = "cmdCerca"
-      Me.cmdCerca.SOLNONEXContextMenu = Nothing
+      Me.cmdCerca.NTSContextMenu = Nothing
       Me.cmdCerca.Size = New System.Drawing.Size(43, 20)
       Me.cmdCerca.TabIndex = 6
       Me.cmdCerca.Text = "Cerca"
@@ -550,8 +550,8 @@ Partial Public Class FRM__HELP
       Me.ckTitoli.Cursor = System.Windows.Forms.Cursors.Hand
       Me.ckTitoli.Location = New System.Drawing.Point(6, 32)
       Me.ckTitoli.Name = "ckTitoli"
-      Me.ckTitoli.SOLNONEXCheckValue = "S"
-      Me.ckTitoli.SOLNONEXUnCheckValue = "N"
+      Me.ckTitoli.NTSCheckValue = "S"
+      Me.ckTitoli.NTSUnCheckValue = "N"
       Me.ckTitoli.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
       Me.ckTitoli.Properties.Appearance.Options.UseBackColor = True
       Me.ckTitoli.Properties.AutoHeight = False
@@ -567,9 +567,9 @@ Partial Public Class FRM__HELP
       Me.edTrova.EditValue = ""
       Me.edTrova.Location = New System.Drawing.Point(6, 5)
       Me.edTrova.Name = "edTrova"
-      Me.edTrova.SOLNONEXDbField = ""
-      Me.edTrova.SOLNONEXForzaVisZoom = False
-      Me.edTrova.SOLNONEXOldValue = ""
+      Me.edTrova.NTSDbField = ""
+      Me.edTrova.NTSForzaVisZoom = False
+      Me.edTrova.NTSOldValue = ""
       Me.edTrova.Properties.AppearanceDisabled.ForeColor = System.Drawing.Color.Black
       Me.edTrova.Properties.AppearanceDisabled.Options.UseForeColor = True
       Me.edTrova.Properties.AutoHeight = False
@@ -588,7 +588,7 @@ Partial Public Class FRM__HELP
       Me.liTrova.ItemHeight = 14
       Me.liTrova.Location = New System.Drawing.Point(3, 57)
       Me.liTrova.Name = "liTrova"
-      Me.liTrova.SOLNONEXDbField = ""
+      Me.liTrova.NTSDbField = ""
       Me.liTrova.Size = New System.Drawing.Size(203, 310)
       Me.liTrova.TabIndex = 7
       '
@@ -616,7 +616,7 @@ Partial Public Class FRM__HELP
       Me.pnCronologia.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnCronologia.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnCronologia.Name = "pnCronologia"
-      Me.pnCronologia.SOLNONEXActiveTrasparency = True
+      Me.pnCronologia.NTSActiveTrasparency = True
       Me.pnCronologia.Size = New System.Drawing.Size(215, 376)
       Me.pnCronologia.TabIndex = 1
       Me.pnCronologia.Text = "SolnonexPanel1"
@@ -627,7 +627,7 @@ Partial Public Class FRM__HELP
       Me.cmdCancellaCronologia.ImageText = ""
       Me.cmdCancellaCronologia.Location = New System.Drawing.Point(0, 352)
       Me.cmdCancellaCronologia.Name = "cmdCancellaCronologia"
-      Me.cmdCancellaCronologia.SOLNONEXContextMenu = Nothing
+      Me.cmdCancellaCronologia.NTSContextMenu = Nothing
       Me.cmdCancellaCronologia.Size = New System.Drawing.Size(108, 24)
       Me.cmdCancellaCronologia.TabIndex = 3
       Me.cmdCancellaCronologia.TabStop = False
@@ -653,7 +653,7 @@ Partial Public Class FRM__HELP
       Me.cmdComprimiCronologia.ImageText = ""
       Me.cmdComprimiCronologia.Location = New System.Drawing.Point(116, 352)
       Me.cmdComprimiCronologia.Name = "cmdComprimiCronologia"
-      Me.cmdComprimiCronologia.SOLNONEXContextMenu = Nothing
+      Me.cmdComprimiCronologia.NTSContextMenu = Nothing
       Me.cmdComprimiCronologia.Size = New System.Drawing.Size(99, 24)
       Me.cmdComprimiCronologia.TabIndex = 2
       Me.cmdComprimiCronologia.TabStop = False
@@ -692,7 +692,7 @@ Partial Public Class FRM__HELP
       Me.pnWebFill.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnWebFill.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnWebFill.Name = "pnWebFill"
-      Me.pnWebFill.SOLNONEXActiveTrasparency = True
+      Me.pnWebFill.NTSActiveTrasparency = True
       Me.pnWebFill.Size = New System.Drawing.Size(463, 286)
       Me.pnWebFill.TabIndex = 1
       Me.pnWebFill.Text = "SolnonexPanel2"
@@ -731,7 +731,7 @@ Partial Public Class FRM__HELP
       Me.pnAggURL.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnAggURL.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnAggURL.Name = "pnAggURL"
-      Me.pnAggURL.SOLNONEXActiveTrasparency = True
+      Me.pnAggURL.NTSActiveTrasparency = True
       Me.pnAggURL.Size = New System.Drawing.Size(463, 286)
       Me.pnAggURL.TabIndex = 0
       '
@@ -753,7 +753,7 @@ Partial Public Class FRM__HELP
       Me.cmdDelURL.ImageText = ""
       Me.cmdDelURL.Location = New System.Drawing.Point(450, 0)
       Me.cmdDelURL.Name = "cmdDelURL"
-      Me.cmdDelURL.SOLNONEXContextMenu = Nothing
+      Me.cmdDelURL.NTSContextMenu = Nothing
       Me.cmdDelURL.Size = New System.Drawing.Size(21, 21)
       Me.cmdDelURL.TabIndex = 2
       Me.cmdDelURL.ToolTip = "Premere per rimuovere l'URL aggiunto"
@@ -788,7 +788,7 @@ Partial Public Class FRM__HELP
       Me.pnEdit.Dock = System.Windows.Forms.DockStyle.Top
       Me.pnEdit.Location = New System.Drawing.Point(0, 0)
       Me.pnEdit.Name = "pnEdit"
-      Me.pnEdit.SOLNONEXActiveTrasparency = True
+      Me.pnEdit.NTSActiveTrasparency = True
       Me.pnEdit.Size = New System.Drawing.Size(472, 88)
       Me.pnEdit.TabIndex = 8
       Me.pnEdit.Text = "SolnonexPanel1"
@@ -808,7 +808,7 @@ Partial Public Class FRM__HELP
       Me.cmdBookmark.ImageText = ""
       Me.cmdBookmark.Location = New System.Drawing.Point(455, 46)
       Me.cmdBookmark.Name = "cmdBookmark"
-      Me.cmdBookmark.SOLNONEXContextMenu = Nothing
+      Me.cmdBookmark.NTSContextMenu = Nothing
       Me.cmdBookmark.Size = New System.Drawing.Size(35, 35)
       Me.cmdBookmark.TabIndex = 15
       Me.cmdBookmark.TabStop = False
@@ -819,8 +819,8 @@ Partial Public Class FRM__HELP
       Me.ckItalic.Cursor = System.Windows.Forms.Cursors.Default
       Me.ckItalic.Location = New System.Drawing.Point(347, 34)
       Me.ckItalic.Name = "ckItalic"
-      Me.ckItalic.SOLNONEXCheckValue = "S"
-      Me.ckItalic.SOLNONEXUnCheckValue = "N"
+      Me.ckItalic.NTSCheckValue = "S"
+      Me.ckItalic.NTSUnCheckValue = "N"
       Me.ckItalic.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
       Me.ckItalic.Properties.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Italic)
       Me.ckItalic.Properties.Appearance.Options.UseBackColor = True
@@ -835,8 +835,8 @@ Partial Public Class FRM__HELP
       Me.ckUnderline.Cursor = System.Windows.Forms.Cursors.Hand
       Me.ckUnderline.Location = New System.Drawing.Point(386, 34)
       Me.ckUnderline.Name = "ckUnderline"
-      Me.ckUnderline.SOLNONEXCheckValue = "S"
-      Me.ckUnderline.SOLNONEXUnCheckValue = "N"
+      Me.ckUnderline.NTSCheckValue = "S"
+      Me.ckUnderline.NTSUnCheckValue = "N"
       Me.ckUnderline.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
       Me.ckUnderline.Properties.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Underline)
       Me.ckUnderline.Properties.Appearance.Options.UseBackColor = True
@@ -851,8 +851,8 @@ Partial Public Class FRM__HELP
       Me.ckBold.Cursor = System.Windows.Forms.Cursors.Default
       Me.ckBold.Location = New System.Drawing.Point(308, 34)
       Me.ckBold.Name = "ckBold"
-      Me.ckBold.SOLNONEXCheckValue = "S"
-      Me.ckBold.SOLNONEXUnCheckValue = "N"
+      Me.ckBold.NTSCheckValue = "S"
+      Me.ckBold.NTSUnCheckValue = "N"
       Me.ckBold.Properties.Appearance.BackColor = System.Drawing.Color.Transparent
       Me.ckBold.Properties.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
       Me.ckBold.Properties.Appearance.Options.UseBackColor = True
@@ -869,7 +869,7 @@ Partial Public Class FRM__HELP
       Me.cmdConfig.ImageText = ""
       Me.cmdConfig.Location = New System.Drawing.Point(327, 57)
       Me.cmdConfig.Name = "cmdConfig"
-      Me.cmdConfig.SOLNONEXContextMenu = Nothing
+      Me.cmdConfig.NTSContextMenu = Nothing
       Me.cmdConfig.Size = New System.Drawing.Size(29, 24)
       Me.cmdConfig.TabIndex = 1
       Me.cmdConfig.TabStop = False
@@ -881,7 +881,7 @@ Partial Public Class FRM__HELP
       Me.cmdRecuperaHTML.ImageText = ""
       Me.cmdRecuperaHTML.Location = New System.Drawing.Point(130, 3)
       Me.cmdRecuperaHTML.Name = "cmdRecuperaHTML"
-      Me.cmdRecuperaHTML.SOLNONEXContextMenu = Nothing
+      Me.cmdRecuperaHTML.NTSContextMenu = Nothing
       Me.cmdRecuperaHTML.Size = New System.Drawing.Size(141, 24)
       Me.cmdRecuperaHTML.TabIndex = 1
       Me.cmdRecuperaHTML.TabStop = False
@@ -894,7 +894,7 @@ Partial Public Class FRM__HELP
       Me.cmdEditor.ImageText = ""
       Me.cmdEditor.Location = New System.Drawing.Point(254, 57)
       Me.cmdEditor.Name = "cmdEditor"
-      Me.cmdEditor.SOLNONEXContextMenu = Nothing
+      Me.cmdEditor.NTSContextMenu = Nothing
       Me.cmdEditor.Size = New System.Drawing.Size(67, 24)
       Me.cmdEditor.TabIndex = 1
       Me.cmdEditor.TabStop = False
@@ -909,7 +909,7 @@ Partial Public Class FRM__HELP
       Me.cbFontDim.Enabled = False
       Me.cbFontDim.Location = New System.Drawing.Point(539, 34)
       Me.cbFontDim.Name = "cbFontDim"
-      Me.cbFontDim.SOLNONEXDbField = ""
+      Me.cbFontDim.NTSDbField = ""
       Me.cbFontDim.Properties.AutoHeight = False
       Me.cbFontDim.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
       Me.cbFontDim.Properties.DropDownRows = 30
@@ -928,7 +928,7 @@ Partial Public Class FRM__HELP
       Me.cbFont.Enabled = False
       Me.cbFont.Location = New System.Drawing.Point(539, 58)
       Me.cbFont.Name = "cbFont"
-      Me.cbFont.SOLNONEXDbField = ""
+      Me.cbFont.NTSDbField = ""
       Me.cbFont.Properties.AutoHeight = False
       Me.cbFont.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
       Me.cbFont.Properties.DropDownRows = 30
@@ -945,7 +945,7 @@ Partial Public Class FRM__HELP
       Me.cmdInsTabe.ImageText = ""
       Me.cmdInsTabe.Location = New System.Drawing.Point(6, 3)
       Me.cmdInsTabe.Name = "cmdInsTabe"
-      Me.cmdInsTabe.SOLNONEXContextMenu = Nothing
+      Me.cmdInsTabe.NTSContextMenu = Nothing
       Me.cmdInsTabe.Size = New System.Drawing.Size(118, 24)
       Me.cmdInsTabe.TabIndex = 7
       Me.cmdInsTabe.TabStop = False
@@ -957,7 +957,7 @@ Partial Public Class FRM__HELP
       Me.cmdListaNum.ImageText = ""
       Me.cmdListaNum.Location = New System.Drawing.Point(6, 57)
       Me.cmdListaNum.Name = "cmdListaNum"
-      Me.cmdListaNum.SOLNONEXContextMenu = Nothing
+      Me.cmdListaNum.NTSContextMenu = Nothing
       Me.cmdListaNum.Size = New System.Drawing.Size(118, 24)
       Me.cmdListaNum.TabIndex = 7
       Me.cmdListaNum.TabStop = False
@@ -968,7 +968,7 @@ Partial Public Class FRM__HELP
       Me.cmdAcapo.ImageText = ""
       Me.cmdAcapo.Location = New System.Drawing.Point(254, 30)
       Me.cmdAcapo.Name = "cmdAcapo"
-      Me.cmdAcapo.SOLNONEXContextMenu = Nothing
+      Me.cmdAcapo.NTSContextMenu = Nothing
       Me.cmdAcapo.Size = New System.Drawing.Size(48, 24)
       Me.cmdAcapo.TabIndex = 7
       Me.cmdAcapo.TabStop = False
@@ -980,7 +980,7 @@ Partial Public Class FRM__HELP
       Me.cmdLista.ImageText = ""
       Me.cmdLista.Location = New System.Drawing.Point(130, 30)
       Me.cmdLista.Name = "cmdLista"
-      Me.cmdLista.SOLNONEXContextMenu = Nothing
+      Me.cmdLista.NTSContextMenu = Nothing
       Me.cmdLista.Size = New System.Drawing.Size(118, 24)
       Me.cmdLista.TabIndex = 7
       Me.cmdLista.TabStop = False
@@ -992,7 +992,7 @@ Partial Public Class FRM__HELP
       Me.cmdControlli.ImageText = ""
       Me.cmdControlli.Location = New System.Drawing.Point(362, 57)
       Me.cmdControlli.Name = "cmdControlli"
-      Me.cmdControlli.SOLNONEXContextMenu = Nothing
+      Me.cmdControlli.NTSContextMenu = Nothing
       Me.cmdControlli.Size = New System.Drawing.Size(65, 24)
       Me.cmdControlli.TabIndex = 7
       Me.cmdControlli.TabStop = False
@@ -1005,7 +1005,7 @@ Partial Public Class FRM__HELP
       Me.cmdImage.ImageText = ""
       Me.cmdImage.Location = New System.Drawing.Point(130, 57)
       Me.cmdImage.Name = "cmdImage"
-      Me.cmdImage.SOLNONEXContextMenu = Nothing
+      Me.cmdImage.NTSContextMenu = Nothing
       Me.cmdImage.Size = New System.Drawing.Size(118, 24)
       Me.cmdImage.TabIndex = 7
       Me.cmdImage.TabStop = False
@@ -1018,7 +1018,7 @@ Partial Public Class FRM__HELP
       Me.cmdEndEdit.ImageText = ""
       Me.cmdEndEdit.Location = New System.Drawing.Point(377, 57)
       Me.cmdEndEdit.Name = "cmdEndEdit"
-      Me.cmdEndEdit.SOLNONEXContextMenu = Nothing
+      Me.cmdEndEdit.NTSContextMenu = Nothing
       Me.cmdEndEdit.Size = New System.Drawing.Size(91, 24)
       Me.cmdEndEdit.TabIndex = 6
       Me.cmdEndEdit.TabStop = False
@@ -1030,7 +1030,7 @@ Partial Public Class FRM__HELP
       Me.cmdLink.ImageText = ""
       Me.cmdLink.Location = New System.Drawing.Point(6, 30)
       Me.cmdLink.Name = "cmdLink"
-      Me.cmdLink.SOLNONEXContextMenu = Nothing
+      Me.cmdLink.NTSContextMenu = Nothing
       Me.cmdLink.Size = New System.Drawing.Size(118, 24)
       Me.cmdLink.TabIndex = 5
       Me.cmdLink.TabStop = False
@@ -1043,7 +1043,7 @@ Partial Public Class FRM__HELP
       Me.cmdAnnulla.ImageText = ""
       Me.cmdAnnulla.Location = New System.Drawing.Point(377, 30)
       Me.cmdAnnulla.Name = "cmdAnnulla"
-      Me.cmdAnnulla.SOLNONEXContextMenu = Nothing
+      Me.cmdAnnulla.NTSContextMenu = Nothing
       Me.cmdAnnulla.Size = New System.Drawing.Size(91, 24)
       Me.cmdAnnulla.TabIndex = 2
       Me.cmdAnnulla.TabStop = False
@@ -1056,20 +1056,20 @@ Partial Public Class FRM__HELP
       Me.cmdSave.ImageText = ""
       Me.cmdSave.Location = New System.Drawing.Point(377, 3)
       Me.cmdSave.Name = "cmdSave"
-      Me.cmdSave.SOLNONEXContextMenu = Nothing
+      Me.cmdSave.NTSContextMenu = Nothing
       Me.cmdSave.Size = New System.Drawing.Size(91, 24)
       Me.cmdSave.TabIndex = 1
       Me.cmdSave.TabStop = False
       Me.cmdSave.Text = "Salva"
       '
-      'SolnonexSplitter1
+      'NtsSplitter1
       '
-      Me.SolnonexSplitter1.BackColor = System.Drawing.SystemColors.ControlDark
-      Me.SolnonexSplitter1.Location = New System.Drawing.Point(224, 37)
-      Me.SolnonexSplitter1.Name = "SolnonexSplitter1"
-      Me.SolnonexSplitter1.Size = New System.Drawing.Size(3, 406)
-      Me.SolnonexSplitter1.TabIndex = 1
-      Me.SolnonexSplitter1.TabStop = False
+      Me.NtsSplitter1.BackColor = System.Drawing.SystemColors.ControlDark
+      Me.NtsSplitter1.Location = New System.Drawing.Point(224, 37)
+      Me.NtsSplitter1.Name = "SolnonexSplitter1"
+      Me.NtsSplitter1.Size = New System.Drawing.Size(3, 406)
+      Me.NtsSplitter1.TabIndex = 1
+      Me.NtsSplitter1.TabStop = False
       '
       'tmTimer
       '
@@ -1086,7 +1086,7 @@ Partial Public Class FRM__HELP
       Me.pnLeft.Dock = System.Windows.Forms.DockStyle.Left
       Me.pnLeft.Location = New System.Drawing.Point(0, 37)
       Me.pnLeft.Name = "pnLeft"
-      Me.pnLeft.SOLNONEXActiveTrasparency = True
+      Me.pnLeft.NTSActiveTrasparency = True
       Me.pnLeft.Size = New System.Drawing.Size(224, 406)
       Me.pnLeft.TabIndex = 3
       '
@@ -1101,7 +1101,7 @@ Partial Public Class FRM__HELP
       Me.pnRight.Dock = System.Windows.Forms.DockStyle.Right
       Me.pnRight.Location = New System.Drawing.Point(702, 37)
       Me.pnRight.Name = "pnRight"
-      Me.pnRight.SOLNONEXActiveTrasparency = True
+      Me.pnRight.NTSActiveTrasparency = True
       Me.pnRight.Size = New System.Drawing.Size(194, 406)
       Me.pnRight.TabIndex = 5
       Me.pnRight.Text = "SolnonexPanel2"
@@ -1139,7 +1139,7 @@ Partial Public Class FRM__HELP
       Me.pnAppunti.LookAndFeel.Style = DevExpress.LookAndFeel.LookAndFeelStyle.UltraFlat
       Me.pnAppunti.LookAndFeel.UseDefaultLookAndFeel = False
       Me.pnAppunti.Name = "pnAppunti"
-      Me.pnAppunti.SOLNONEXActiveTrasparency = True
+      Me.pnAppunti.NTSActiveTrasparency = True
       Me.pnAppunti.Size = New System.Drawing.Size(185, 376)
       Me.pnAppunti.TabIndex = 1
       Me.pnAppunti.Text = "SolnonexPanel2"
@@ -1150,20 +1150,20 @@ Partial Public Class FRM__HELP
       Me.edAppunti.Dock = System.Windows.Forms.DockStyle.Fill
       Me.edAppunti.Location = New System.Drawing.Point(0, 0)
       Me.edAppunti.Name = "edAppunti"
-      Me.edAppunti.SOLNONEXDbField = ""
+      Me.edAppunti.NTSDbField = ""
       Me.edAppunti.RightToLeft = System.Windows.Forms.RightToLeft.No
       Me.edAppunti.Size = New System.Drawing.Size(185, 376)
       Me.edAppunti.TabIndex = 0
       '
-      'SolnonexSplitter3
+      'NtsSplitter3
       '
-      Me.SolnonexSplitter3.BackColor = System.Drawing.SystemColors.ControlDark
-      Me.SolnonexSplitter3.Dock = System.Windows.Forms.DockStyle.Right
-      Me.SolnonexSplitter3.Location = New System.Drawing.Point(699, 37)
-      Me.SolnonexSplitter3.Name = "SolnonexSplitter3"
-      Me.SolnonexSplitter3.Size = New System.Drawing.Size(3, 406)
-      Me.SolnonexSplitter3.TabIndex = 6
-      Me.SolnonexSplitter3.TabStop = False
+      Me.NtsSplitter3.BackColor = System.Drawing.SystemColors.ControlDark
+      Me.NtsSplitter3.Dock = System.Windows.Forms.DockStyle.Right
+      Me.NtsSplitter3.Location = New System.Drawing.Point(699, 37)
+      Me.NtsSplitter3.Name = "SolnonexSplitter3"
+      Me.NtsSplitter3.Size = New System.Drawing.Size(3, 406)
+      Me.NtsSplitter3.TabIndex = 6
+      Me.NtsSplitter3.TabStop = False
       '
       'pnFill
       '
@@ -1179,7 +1179,7 @@ Partial Public Class FRM__HELP
       Me.pnFill.Dock = System.Windows.Forms.DockStyle.Fill
       Me.pnFill.Location = New System.Drawing.Point(227, 37)
       Me.pnFill.Name = "pnFill"
-      Me.pnFill.SOLNONEXActiveTrasparency = True
+      Me.pnFill.NTSActiveTrasparency = True
       Me.pnFill.Size = New System.Drawing.Size(472, 406)
       Me.pnFill.TabIndex = 7
       Me.pnFill.Text = "SolnonexPanel2"
@@ -1199,9 +1199,9 @@ Partial Public Class FRM__HELP
       Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
       Me.ClientSize = New System.Drawing.Size(896, 443)
       Me.Controls.Add(Me.pnFill)
-      Me.Controls.Add(Me.SolnonexSplitter3)
+      Me.Controls.Add(Me.NtsSplitter3)
       Me.Controls.Add(Me.pnRight)
-      Me.Controls.Add(Me.SolnonexSplitter1)
+      Me.Controls.Add(Me.NtsSplitter1)
       Me.Controls.Add(Me.pnLeft)
       Me.Controls.Add(Me.pnTop)
       Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -47,7 +47,7 @@ Partial Public Class FRM__HELP
     ''' Returns False only when reading the document fails. A failure writing the backup is logged
     ''' inside the function, and True is still returned.
     ''' </summary>
-    Public Overridable Function BackupHTML(ByRef strTxt As String) As Boolean
+    Public Overridable Function BackupHTML(Optional ByRef strTxt As String = "") As Boolean
         Dim myFile As IO.StreamWriter = Nothing
         Dim Di As DirectoryInfo = Nothing
         Dim fileEs As FileInfo = Nothing
