@@ -453,7 +453,7 @@ Partial Public Class FRM__HELP
             ' tree.
             If Not WebBrows.Document Is Nothing Then
                 ' La webbrows punta ad un file html
-                strPageHTML = WebBrows.Document.Url.LocalPath.Substring(WebBrows.Document.Url.LocalPath.LastIndexOf(strSep) + 1)
+                strPageHTML = IO.Path.GetFileName(WebBrows.Document.Url.LocalPath)
                 If TreeNodeValidate(trContenuto.Nodes, strPageHTML) Then
                     ' Trovato in TreeView HTML
                     trPDF.SelectedNode = Nothing

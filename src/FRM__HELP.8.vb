@@ -378,7 +378,7 @@ Partial Public Class FRM__HELP
                 ' they depend on StartEdit having run first.
                 docHTML = WebBrows.Document.DomDocument
 
-                lbPage.Text = WebBrows.Url.ToString.Substring(8).Replace("/", "\")
+                lbPage.Text = WebBrows.Url.LocalPath
                 ' Navigation is turned off and the side and top panels are disabled while in
                 ' design mode, so the page cannot be left with edits unsaved.
                 docHTML.designMode = "On"

@@ -25,7 +25,7 @@ Public Class FRM__CHIL
     End Sub
 
     Private Sub AlzaActivatedFirst()
-        If bActivatedFirst Then Return
+        If bActivatedFirst OrElse IsDisposed OrElse Not Visible Then Return
         bActivatedFirst = True
         RaiseEvent ActivatedFirst(Me, EventArgs.Empty)
     End Sub

@@ -1,0 +1,46 @@
+' Scelta del tipo di elenco da inserire nella pagina in modifica: puntato o numerato.
+Partial Public Class FRM__HELE
+    Inherits FRM__CHIL
+
+    Public oCallParams As CLE__CLDP
+
+    Public Overloads Function Init(ByRef Menu As CLE__MENU, ByRef Param As CLE__CLDP, Optional ByVal Ditta As String = "", Optional ByRef SharedControls As CLE__EVNT = Nothing) As Boolean
+
+        oMenu = Menu
+        oApp = oMenu.App
+
+        oCallParams = Param
+
+        If Ditta <> "" Then
+            Me.DittaCorrente = Ditta
+        Else
+            Me.DittaCorrente = oApp.Ditta
+        End If
+
+        Me.InitializeComponent()
+
+        Return True
+
+    End Function
+
+    Public Overridable Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
+        Try
+            ' bPar2 True asks for a bulleted list, False for a numbered one.
+            oCallParams.bPar2 = optPuntato.Checked
+            oCallParams.bPar1 = True
+            Me.Close()
+        Catch ex As Exception
+            Dim strErr As String = CLN__STD.GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
+        End Try
+    End Sub
+
+    Public Overridable Sub cmdAnnulla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnnulla.Click
+        Try
+            oCallParams.bPar1 = False
+            Me.Close()
+        Catch ex As Exception
+            Dim strErr As String = CLN__STD.GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,126 @@
+Imports System.Linq
+
+''' <summary>
+''' The test bench: opens FRM__HELP as the launcher does, on a copy of the sample guide and a fresh
+''' work folder, pumps its messages and answers the modal dialogs it opens.
+''' </summary>
+Public Module Banco
+
+    Public ReadOnly RepoDir As String = TrovaRepo()
+    Private ReadOnly lstRisposte As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Public ReadOnly Inattesi As New List(Of String)
+    Private WithEvents tmRisposte As Timer
+
+    Private Function TrovaRepo() As String
+        Dim strDir As String = TestContext.CurrentContext.TestDirectory
+        Do Until Directory.Exists(Path.Combine(strDir, "stubs", "guide"))
+            strDir = Path.GetDirectoryName(strDir)
+        Loop
+        Return strDir
+    End Function
+
+    Public Function NuovaCartella() As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "helptest", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(strDir)
+        Return strDir
+    End Function
+
+    ''' <summary>A copy of the sample guide (with its help -> Help link) that a test may change.</summary>
+    Public Function NuovaGuida() As String
+        Dim strDir As String = NuovaCartella()
+        Process.Start("cp", "-a """ & Path.Combine(RepoDir, "stubs", "guide") & "/."" """ & strDir & """").WaitForExit()
+        Return strDir
+    End Function
+
+    Public Function NuovoMenu(Optional ByVal strGuide As String = Nothing, Optional ByVal strWork As String = Nothing) As CLE__MENU
+        Return Launcher.CreaMenu(If(strGuide, NuovaGuida()), If(strWork, NuovaCartella()))
+    End Function
+
+    ''' <summary>Creates, initialises and shows the viewer as the launcher does, and lets it settle.</summary>
+    Public Function Apri(ByVal oMenu As CLE__MENU, ByVal ParamArray args() As String) As FRM__HELP
+        Dim frm As FRM__HELP = Launcher.CreaHelp(oMenu, args)
+        frm.Show()
+        Attendi()
+        Return frm
+    End Function
+
+    Public Sub Attendi(Optional ByVal iMs As Integer = 300)
+        Dim t As Date = Now.AddMilliseconds(iMs)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < t
+    End Sub
+
+    ''' <summary>Queues the answer to the next modal form of type T that opens.</summary>
+    Public Sub Rispondi(Of T As Form)(ByVal azione As Action(Of T))
+        lstRisposte.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) azione(CType(f, T))))
+        If tmRisposte Is Nothing Then
+            tmRisposte = New Timer With {.Interval = 100}
+            tmRisposte.Start()
+        End If
+    End Sub
+
+    ''' <summary>Answers a host message box or input box by the name of its button.</summary>
+    Public Sub RispondiMsg(ByVal strButton As String)
+        Rispondi(Of NTSMessageBox)(Sub(f) Premi(f, strButton))
+    End Sub
+
+    Public Sub RispondiInput(ByVal strText As String)
+        Rispondi(Of NTSInputBox)(Sub(f)
+                                     f.Controls("edText").Text = strText
+                                     Premi(f, "cmdOk")
+                                 End Sub)
+    End Sub
+
+    Public Sub Premi(ByVal frm As Control, ByVal strButton As String)
+        CType(frm.Controls.Find(strButton, True)(0), Button).PerformClick()
+    End Sub
+
+    Public ReadOnly Property RisposteAperte As Integer
+        Get
+            Return lstRisposte.Count
+        End Get
+    End Property
+
+    Private dicAperti As New Dictionary(Of Form, Date)
+
+    ''' <summary>Answers queued forms in order; a modal form nobody answers is closed after 5 s and noted.</summary>
+    Private Sub tmRisposte_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmRisposte.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not frm.Modal OrElse Not frm.Visible Then Continue For
+            If lstRisposte.Count > 0 AndAlso lstRisposte(0).Key.IsInstanceOfType(frm) Then
+                Dim az As Action(Of Form) = lstRisposte(0).Value
+                lstRisposte.RemoveAt(0)
+                dicAperti.Remove(frm)
+                az(frm)
+                Return
+            End If
+            If Not dicAperti.ContainsKey(frm) Then dicAperti(frm) = Now
+            If Now > dicAperti(frm).AddSeconds(5) Then
+                Inattesi.Add(frm.GetType.Name & ": " & String.Join(" ", frm.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                dicAperti.Remove(frm)
+                frm.DialogResult = DialogResult.Cancel
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Closes every form left open and checks that nothing went wrong unseen.</summary>
+    Public Sub Chiudi(ByVal oMenu As CLE__MENU)
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+            frm.Close()
+            frm.Dispose()
+        Next
+        Attendi(100)
+        Dim strLog As String = oMenu.App.ErrorLogFile
+        Dim strErr As String = If(File.Exists(strLog), File.ReadAllText(strLog), "")
+        Dim strInattesi As String = String.Join("; ", Inattesi)
+        Dim iRisposte As Integer = lstRisposte.Count
+        Inattesi.Clear()
+        lstRisposte.Clear()
+        Assert.That(iRisposte, [Is].EqualTo(0), "expected dialogs that never opened")
+        Assert.That(strInattesi, [Is].Empty, "dialogs nobody answered")
+        Assert.That(strErr, [Is].Empty, "error log")
+    End Sub
+
+End Module
