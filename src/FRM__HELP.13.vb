@@ -144,6 +144,7 @@ Partial Public Class FRM__HELP
 
                         CLN__STD.Codifica(strURL)
                         oMenu.SaveSettingBus("BS--HELP", "RECENT", "USER", "URL", strURL, " ", "NNS", "...", "...")
+                        CLN__STD.Decodifica(strURL)
                         oMenu.SaveSettingBus("BS--HELP", "RECENT", "USER", "TITLE", strTitolo, " ", "NNS", "...", "...")
                         TabPageView1.Text = strTitolo
                         TabPageView1.Image = Nothing

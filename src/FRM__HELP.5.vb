@@ -626,7 +626,9 @@ Partial Public Class FRM__HELP
             dttPage.WriteXml(oApp.Dir & "\help.xml")
             ' Stamping help.xml with the newest page time, not the build time, makes the next
             ' staleness check compare page against page.
-            IO.File.SetLastWriteTime(oApp.Dir & "\help.xml", LastDate)
+            ' Nine ticks more round the stamp up where the file system keeps whole microseconds only, so
+            ' it is never older than the newest page it was built from.
+            IO.File.SetLastWriteTime(oApp.Dir & "\help.xml", LastDate.AddTicks(9))
             lbAvviso.Visible = False
             lbAvviso.Text = "Creazione indice in corso ..."
          End If

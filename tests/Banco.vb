@@ -7,7 +7,7 @@ Imports System.Linq
 Public Module Banco
 
     Public ReadOnly RepoDir As String = TrovaRepo()
-    Private ReadOnly lstRisposte As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly lstRisposte As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Public ReadOnly Inattesi As New List(Of String)
     Private WithEvents tmRisposte As Timer
 
@@ -54,7 +54,12 @@ Public Module Banco
 
     ''' <summary>Queues the answer to the next modal form of type T that opens.</summary>
     Public Sub Rispondi(Of T As Form)(ByVal azione As Action(Of T))
-        lstRisposte.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) azione(CType(f, T))))
+        Rispondi(Function(f) TypeOf f Is T, Sub(f) azione(CType(f, T)))
+    End Sub
+
+    ''' <summary>Queues the answer to the next modal form that the test recognises.</summary>
+    Public Sub Rispondi(ByVal riconosci As Func(Of Form, Boolean), ByVal azione As Action(Of Form))
+        lstRisposte.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(riconosci, azione))
         If tmRisposte Is Nothing Then
             tmRisposte = New Timer With {.Interval = 100}
             tmRisposte.Start()
@@ -89,7 +94,7 @@ Public Module Banco
     Private Sub tmRisposte_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmRisposte.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not frm.Modal OrElse Not frm.Visible Then Continue For
-            If lstRisposte.Count > 0 AndAlso lstRisposte(0).Key.IsInstanceOfType(frm) Then
+            If lstRisposte.Count > 0 AndAlso lstRisposte(0).Key(frm) Then
                 Dim az As Action(Of Form) = lstRisposte(0).Value
                 lstRisposte.RemoveAt(0)
                 dicAperti.Remove(frm)

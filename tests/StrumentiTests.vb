@@ -16,6 +16,7 @@ Public Class StrumentiTests
     End Function
 
     Private Shared Function Cerca(ByVal frm As FRM__HELP, ByVal strTesto As String) As String()
+        frm.tsHelp.SelectedTabPage = frm.TabPage2
         frm.edTrova.Text = strTesto
         frm.cmdCerca.PerformClick()
         Attendi(100)
@@ -72,6 +73,9 @@ Public Class StrumentiTests
     <Test>
     Public Sub Ricerca_IndiceRicostruitoSoloSeUnaPaginaERecente()
         Dim strGuide As String = NuovaGuida()
+        For Each strFile As String In Directory.GetFiles(Path.Combine(strGuide, "Help", "html"))
+            File.SetLastWriteTime(strFile, New Date(2020, 1, 1))
+        Next
         oMenu = NuovoMenu(strGuide)
         Assert.That(Cerca(Apri(oMenu), "scadenzario"), [Is].EqualTo({"AM: Fatturazione"}))
         Dim strIndice As String = Path.Combine(oMenu.App.Dir, "help.xml")
@@ -198,6 +202,7 @@ Public Class StrumentiTests
         Assert.That(frm.trPDF.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text), [Is].EqualTo({"Alfa", "Comune"}))
         oMenu.SaveSettingBus("BS--HELP", "OPZIONI", ".", "ElencoFilePDFCondivisi", "", " ", "...", "...", "...")
         frm = Riapri()
+        frm.tsHelp.SelectedTabPage = frm.TabPageFile0
         frm.trPDF.SelectedNode = frm.trPDF.Nodes(0)
         frm.cmdRimuoviPDF.PerformClick()
         Attendi()
@@ -275,6 +280,8 @@ Public Class StrumentiTests
         oMenu = NuovoMenu()
         Dim frm As FRM__HELP = Apri(oMenu)
         Dim docStampa As Drawing.Printing.PrintDocument = Nothing
+        ' With no printer installed, Mono's preview reports it in a message box of its own first.
+        Rispondi(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) f.Close())
         Rispondi(Of PrintPreviewDialog)(Sub(f)
                                             docStampa = f.Document
                                             f.Close()
@@ -290,9 +297,16 @@ Public Class StrumentiTests
         Assert.That(frm.cmdPrintArgomento.Enabled, [Is].True)
         Dim strMostrata As String = ""
         Rispondi(Of FRM__PRIN)(Sub(f)
-                                   strMostrata = f.Controls.Find("WebBrows", True).Cast(Of NTSWebBrowser).First.Url.LocalPath
-                                   f.Close()
+                                   strMostrata = f.WebBrows.Url.LocalPath
+                                   f.BeginInvoke(New Action(Sub() Premi(f, "cmdOk")))
                                End Sub)
+        Rispondi(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) f.Close())
+        docStampa = Nothing
+        Rispondi(Of PrintPreviewDialog)(Sub(f)
+                                            docStampa = f.Document
+                                            f.Close()
+                                        End Sub)
+        Rispondi(Of FRM__PRIN)(Sub(f) Premi(f, "cmdAnnulla"))
         frm.cmdPrintArgomento.PerformClick()
         Attendi()
         Dim strStampa As String = Path.Combine(oMenu.App.Dir, "stampa_utente.htm")
@@ -300,6 +314,7 @@ Public Class StrumentiTests
         Dim strTesto As String = File.ReadAllText(strStampa)
         Assert.That(strTesto.IndexOf("Ordini clienti"), [Is].LessThan(strTesto.IndexOf("Evasione degli ordini")).And.GreaterThan(-1))
         Assert.That(File.Exists(Path.Combine(oMenu.App.Dir, "style_topic.css")), [Is].True)
+        Assert.That(docStampa, [Is].Not.Null)
     End Sub
 
 End Class

@@ -16,7 +16,7 @@ Public Class ViewerTests
     End Function
 
     Private Shared Function Espansi(ByVal nodes As TreeNodeCollection) As Integer
-        Return nodes.Cast(Of TreeNode).Sum(Function(n) If(n.IsExpanded, 1, 0) + Espansi(n.Nodes))
+        Return nodes.Cast(Of TreeNode).Sum(Function(n) If(n.IsExpanded And n.Nodes.Count > 0, 1, 0) + Espansi(n.Nodes))
     End Function
 
     <Test>

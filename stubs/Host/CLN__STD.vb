@@ -79,10 +79,18 @@ Public Module CLN__STD
         Return False
     End Function
 
-    ''' <summary>Starts a program, or opens a document with the program the desktop gives it.</summary>
+    ''' <summary>
+    ''' Starts a program with its arguments; a document (a file given without arguments) is handed
+    ''' to the desktop's opener, xdg-open.
+    ''' </summary>
     Public Function NTSProcessStart(ByVal strFile As String, ByVal strArgs As String) As Boolean
         Try
-            Process.Start(New ProcessStartInfo(strFile.Trim(""""c).Replace("\", Path.DirectorySeparatorChar), strArgs) With {.UseShellExecute = True})
+            strFile = strFile.Trim(""""c).Replace("\", "/")
+            If strArgs = "" AndAlso File.Exists(strFile) Then
+                Process.Start(New ProcessStartInfo("xdg-open", """" & strFile & """") With {.UseShellExecute = False})
+            Else
+                Process.Start(New ProcessStartInfo(strFile, strArgs) With {.UseShellExecute = False})
+            End If
             Return True
         Catch ex As Exception
             GestError(ex, Nothing, strFile)
