@@ -11,6 +11,31 @@ Public Module Banco
     Public ReadOnly Inattesi As New List(Of String)
     Private WithEvents tmRisposte As Timer
 
+    Private ReadOnly strAperti As String = PreparaApertura()
+
+    ''' <summary>Puts first on PATH a desktop opener (xdg-open) that notes what it is asked to open.</summary>
+    Private Function PreparaApertura() As String
+        Dim strBin As String = NuovaCartella()
+        Dim strLog As String = Path.Combine(strBin, "aperti.txt")
+        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$1"" >> '" & strLog & "'" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(strBin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", strBin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return strLog
+    End Function
+
+    ''' <summary>The files opened with the desktop's opener so far, waiting a little for the last one.</summary>
+    Public Function Aperti(Optional ByVal iAttesi As Integer = 1) As String()
+        For i As Integer = 1 To 30
+            If File.Exists(strAperti) AndAlso File.ReadAllLines(strAperti).Length >= iAttesi Then Exit For
+            Attendi(100)
+        Next
+        Return If(File.Exists(strAperti), File.ReadAllLines(strAperti), New String() {})
+    End Function
+
+    Public Sub AzzeraAperti()
+        File.Delete(strAperti)
+    End Sub
+
     Private Function TrovaRepo() As String
         Dim strDir As String = TestContext.CurrentContext.TestDirectory
         Do Until Directory.Exists(Path.Combine(strDir, "stubs", "guide"))
@@ -39,6 +64,7 @@ Public Module Banco
     ''' <summary>Creates, initialises and shows the viewer as the launcher does, and lets it settle.</summary>
     Public Function Apri(ByVal oMenu As CLE__MENU, ByVal ParamArray args() As String) As FRM__HELP
         Dim frm As FRM__HELP = Launcher.CreaHelp(oMenu, args)
+        AvviaRisposte()
         frm.Show()
         Attendi()
         Return frm
@@ -60,6 +86,10 @@ Public Module Banco
     ''' <summary>Queues the answer to the next modal form that the test recognises.</summary>
     Public Sub Rispondi(ByVal riconosci As Func(Of Form, Boolean), ByVal azione As Action(Of Form))
         lstRisposte.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(riconosci, azione))
+        AvviaRisposte()
+    End Sub
+
+    Private Sub AvviaRisposte()
         If tmRisposte Is Nothing Then
             tmRisposte = New Timer With {.Interval = 100}
             tmRisposte.Start()

@@ -192,8 +192,9 @@ Public Class StrumentiTests
         frm.trPDF_AfterSelect(frm.trPDF, New TreeViewEventArgs(nodZeta, TreeViewAction.ByMouse))
         Attendi()
         Assert.That(frm.WebBrows.Url.LocalPath, [Is].EqualTo(Path.Combine(strPdf, "Zeta.pdf")))
-        Dim strApri As String = ApriConVisore(Sub() frm.cmdOpenPdf.PerformClick())
-        Assert.That(strApri, [Is].EqualTo(Path.Combine(strPdf, "Zeta.pdf")))
+        AzzeraAperti()
+        frm.cmdOpenPdf.PerformClick()
+        Assert.That(Aperti(), [Is].EqualTo({Path.Combine(strPdf, "Zeta.pdf")}))
 
         frm.cmdRimuoviPDF.PerformClick()
         Attendi()
@@ -209,26 +210,6 @@ Public Class StrumentiTests
         Assert.That(frm.trPDF.Nodes.Count, [Is].EqualTo(0))
         Assert.That(Pagina(frm), [Is].EqualTo("business.htm"))
     End Sub
-
-    ''' <summary>Runs the action with a desktop opener on PATH that records what it was asked to open.</summary>
-    Private Shared Function ApriConVisore(ByVal azione As Action) As String
-        Dim strBin As String = NuovaCartella()
-        Dim strOut As String = Path.Combine(strBin, "aperto.txt")
-        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & strOut & "'" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(strBin, "xdg-open")).WaitForExit()
-        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
-        Try
-            azione()
-            For i As Integer = 1 To 50
-                If File.Exists(strOut) Then Exit For
-                Attendi(100)
-            Next
-        Finally
-            Environment.SetEnvironmentVariable("PATH", strPath)
-        End Try
-        Return If(File.Exists(strOut), File.ReadAllText(strOut), "")
-    End Function
 
     Private Shared Function Tutti(ByVal ctrl As Control) As List(Of Control)
         Dim lst As New List(Of Control)

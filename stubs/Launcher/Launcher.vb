@@ -3,7 +3,7 @@
 ' Init with the call parameters and runs it.
 ' Folders: HELP_GUIDE = the guide root (default: stubs/guide), HELP_WORKDIR = the writable work
 ' folder (default: ~/.helpviewer); HELP_REMOTE_URL, when set, is stored as the setting
-' OPZIONI/HelpRemotoURL (the address of the help web service).
+' OPZIONI/HelpRemotoURL (the address of the help web service) and as the form's fallback address.
 Imports System.IO
 Imports System.Windows.Forms
 
@@ -48,7 +48,10 @@ Public Module Launcher
         If Not String.IsNullOrEmpty(strUrl) Then oMenu.SaveSettingBus("OPZIONI", ".", ".", "HelpRemotoURL", strUrl, " ", "...", "...", "...")
         Application.EnableVisualStyles()
         Dim frm As FRM__HELP = CreaHelp(oMenu, args)
-        If frm IsNot Nothing Then Application.Run(frm)
+        If frm Is Nothing Then Return
+        ' The service's fallback address is this machine's service too, never the maker's.
+        If Not String.IsNullOrEmpty(strUrl) Then frm.strWeb = strUrl
+        Application.Run(frm)
     End Sub
 
 End Module
