@@ -111,6 +111,10 @@ Public Class OnlineTests
                                        "analitica.htm", "inventario.htm", "listini.htm", "versione.htm"}))
         Assert.That(frm.WebBrows.Url.ToString, [Is].EqualTo(Pagina("business.htm")))
         Assert.That({frm.trContenuto.Visible, frm.cmdHome.Visible, frm.pnFill.Visible}, [Is].All.True)
+        ' Online pages are not edited: the edit keys ask for no password.
+        frm.FRM__HELP_KeyDown(frm, New KeyEventArgs(Keys.Control Or Keys.Alt Or Keys.Home))
+        Attendi()
+        Assert.That(frm.pnEdit.Visible, [Is].False)
     End Sub
 
     <Test>
