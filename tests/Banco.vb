@@ -108,6 +108,25 @@ Public Module Banco
                                  End Sub)
     End Sub
 
+    ''' <summary>Answers Mono's file dialog: types the path into the file name box and presses Open.</summary>
+    Public Sub RispondiFile(ByVal strFile As String)
+        Rispondi(Function(f) f.GetType.FullName.StartsWith("System.Windows.Forms.CommonDialog"),
+                 Sub(f)
+                     Dim ctrls As List(Of Control) = Tutti(f)
+                     ctrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
+                     ctrls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                 End Sub)
+    End Sub
+
+    Private Function Tutti(ByVal ctrl As Control) As List(Of Control)
+        Dim lst As New List(Of Control)
+        For Each c As Control In ctrl.Controls
+            lst.Add(c)
+            lst.AddRange(Tutti(c))
+        Next
+        Return lst
+    End Function
+
     Public Sub Premi(ByVal frm As Control, ByVal strButton As String)
         CType(frm.Controls.Find(strButton, True)(0), Button).PerformClick()
     End Sub

@@ -243,11 +243,7 @@ Public Class EditTests
         Dim strEditor As String = Path.Combine(strDir, "editor.sh")
         File.WriteAllText(strEditor, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & strDir & "/aperto.txt'" & vbLf)
         Process.Start("chmod", "+x " & strEditor).WaitForExit()
-        Rispondi(Of Form)(Sub(f)
-                              Dim ctrls = Tutti(f)
-                              ctrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strEditor
-                              ctrls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                          End Sub)
+        RispondiFile(strEditor)
         frm.cmdConfig_Click(frm.cmdConfig, EventArgs.Empty)
         Assert.That(oMenu.GetSettingBus("BS--HELP", "RECENT", "USER", "Editor", "", " ", ""), [Is].EqualTo(strEditor))
         frm.cmdEditor_Click(frm.cmdEditor, EventArgs.Empty)
@@ -257,15 +253,6 @@ Public Class EditTests
         Next
         Assert.That(File.ReadAllText(Path.Combine(strDir, "aperto.txt")), [Is].EqualTo(frm.lbPage.Text))
     End Sub
-
-    Private Shared Function Tutti(ByVal ctrl As Control) As List(Of Control)
-        Dim lst As New List(Of Control)
-        For Each c As Control In ctrl.Controls
-            lst.Add(c)
-            lst.AddRange(Tutti(c))
-        Next
-        Return lst
-    End Function
 
     <Test>
     Public Sub DecodStrModuli_CodiciSconosciutiEVuoto()

@@ -168,11 +168,7 @@ Public Class StrumentiTests
         oMenu = NuovoMenu()
         oMenu.SaveSettingBus("BS--HELP", "OPZIONI", ".", "ElencoFilePDFCondivisi", Path.Combine(strPdf, "Comune.pdf"), " ", "...", "...", "...")
         Dim frm As FRM__HELP = Apri(oMenu)
-        Rispondi(Of Form)(Sub(f)
-                              Dim ctrls = Tutti(f)
-                              ctrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path.Combine(strPdf, "Zeta.pdf")
-                              ctrls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                          End Sub)
+        RispondiFile(Path.Combine(strPdf, "Zeta.pdf"))
         frm.tsHelp.SelectedTabPage = frm.TabPageFile0
         frm.cmdSfogliaPdf.PerformClick()
         Attendi()
@@ -210,15 +206,6 @@ Public Class StrumentiTests
         Assert.That(frm.trPDF.Nodes.Count, [Is].EqualTo(0))
         Assert.That(Pagina(frm), [Is].EqualTo("business.htm"))
     End Sub
-
-    Private Shared Function Tutti(ByVal ctrl As Control) As List(Of Control)
-        Dim lst As New List(Of Control)
-        For Each c As Control In ctrl.Controls
-            lst.Add(c)
-            lst.AddRange(Tutti(c))
-        Next
-        Return lst
-    End Function
 
     <Test>
     Public Sub Url_AggiuntoSalvatoNonRicaricatoRimosso()
