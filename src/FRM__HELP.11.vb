@@ -22,8 +22,9 @@ Partial Public Class FRM__HELP
     Public Overridable Sub edTrova_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles edTrova.Leave
         Try
             ' Focus moving from the search box into the suggestion list must not hide the list, or
-            ' it could not be clicked or navigated.
-            If lsbProposta.Focused = False Then lsbProposta.Visible = False
+            ' it could not be clicked or navigated. Leave can come before the list has focus, when
+            ' the form's ActiveControl already is the list.
+            If lsbProposta.Focused = False And Not ActiveControl Is lsbProposta Then lsbProposta.Visible = False
         Catch ex As Exception
             Dim strMsg As String = GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
         End Try
@@ -103,7 +104,7 @@ Partial Public Class FRM__HELP
         Dim strTime As String = ""
         Dim datNow As Date = Now
         Try
-            strOpen = edTrova.Text.Trim
+            strOpen = edTrova.Text.Trim.ToLower
             ' This stamp is not zero-padded, so its length varies with the date and time.
             strTime = datNow.Year.ToString & datNow.Month.ToString & datNow.Day.ToString & datNow.Hour.ToString & datNow.Minute.ToString & datNow.Second.ToString & Format(datNow.Millisecond, "000")
             strOpen = CStrSQL(strOpen)

@@ -127,6 +127,23 @@ Public Module Banco
         Return lst
     End Function
 
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal strName As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal dpy As IntPtr, ByVal win As IntPtr, ByVal iRevert As Integer, ByVal iTime As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal dpy As IntPtr) As Integer
+    Private dpyTastiera As IntPtr
+
+    ''' <summary>Gives the form the keyboard, as a click on its window does, and types the keys
+    ''' through the message queue into its focused control (Mono's SendKeys goes to the window
+    ''' that has the X input focus).</summary>
+    Public Sub Digita(ByVal frm As Form, ByVal strTasti As String)
+        If dpyTastiera = IntPtr.Zero Then dpyTastiera = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(dpyTastiera, frm.Handle, 2, IntPtr.Zero)
+        XFlush(dpyTastiera)
+        Attendi(50)
+        SendKeys.SendWait(strTasti)
+        Attendi(150)
+    End Sub
+
     Public Sub Premi(ByVal frm As Control, ByVal strButton As String)
         CType(frm.Controls.Find(strButton, True)(0), Button).PerformClick()
     End Sub

@@ -324,6 +324,11 @@ Namespace DevExpress.XtraEditors
         Inherits ListBox
         Implements ISupportInitialize
         Public Property ShowToolTips As Boolean
+        ''' <summary>Takes the height its callers set, inside a one-pixel border.</summary>
+        Public Sub New()
+            IntegralHeight = False
+            BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        End Sub
         Public ReadOnly Property ItemCount As Integer
             Get
                 Return Items.Count
