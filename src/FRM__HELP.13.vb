@@ -44,7 +44,7 @@ Partial Public Class FRM__HELP
                     For Each nodo In trPDF.Nodes
                         If nodo.Name.ToUpper = nodoCorrente.Name.ToUpper Then
                             trPDF.SelectedNode = nodo
-                            WebBrows.Navigate(nodoCorrente.Name.ToUpper)
+                            WebBrows.Navigate(nodoCorrente.Name)
                             trContenuto.SelectedNode = Nothing
                             Exit For
                         End If
@@ -54,7 +54,7 @@ Partial Public Class FRM__HELP
                     ' left the home page is shown.
                     If trPDF.Nodes.Count > 0 Then
                         trPDF.SelectedNode = trPDF.Nodes(0)
-                        WebBrows.Navigate(trPDF.SelectedNode.Name.ToUpper)
+                        WebBrows.Navigate(trPDF.SelectedNode.Name)
                         trContenuto.SelectedNode = Nothing
                     Else
                         cmdHome_Click(cmdHome, Nothing)

@@ -206,6 +206,7 @@ Public Class StrumentiTests
         frm.cmdRimuoviPDF.PerformClick()
         Attendi()
         Assert.That(frm.trPDF.SelectedNode.Text, [Is].EqualTo("Comune"))
+        Assert.That(frm.WebBrows.Url.LocalPath, [Is].EqualTo(Path.Combine(strPdf, "Comune.pdf")), "the neighbour's PDF is shown")
         frm = Riapri()
         Assert.That(frm.trPDF.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text), [Is].EqualTo({"Alfa", "Comune"}))
         oMenu.SaveSettingBus("BS--HELP", "OPZIONI", ".", "ElencoFilePDFCondivisi", "", " ", "...", "...", "...")

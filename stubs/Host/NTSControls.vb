@@ -9,6 +9,11 @@ End Class
 Public Class NTSPanel
     Inherits DevExpress.XtraEditors.PanelControl
     Public Property NTSActiveTrasparency As Boolean
+    ''' <summary>Where AllowDrop is on, dragged files are accepted as a copy.</summary>
+    Protected Overrides Sub OnDragEnter(ByVal e As DragEventArgs)
+        If AllowDrop AndAlso e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+        MyBase.OnDragEnter(e)
+    End Sub
 End Class
 
 Public Class NTSTabControl

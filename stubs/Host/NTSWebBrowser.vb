@@ -35,6 +35,13 @@ Public Class NTSWebBrowser
         AddHandler Box.TextChanged, Sub() If mDoc IsNot Nothing Then mDoc.Text = Box.Text
     End Sub
 
+    ''' <summary>Mono's text box takes its one-line height when its handle is created (here when a
+    ''' hidden tab is first shown), so the page fills the control again once it is created.</summary>
+    Protected Overrides Sub OnCreateControl()
+        MyBase.OnCreateControl()
+        PerformLayout()
+    End Sub
+
     Public ReadOnly Property Url As Uri
         Get
             Return mUrl
