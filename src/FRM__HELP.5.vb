@@ -238,6 +238,7 @@ Partial Public Class FRM__HELP
             Exit Sub
          End If
 
+         bHelpOnlineExist = True
          lbAvviso.Visible = True
 
          strRisultato = objResultWs.ToString().Split("§"c)
@@ -353,7 +354,8 @@ Partial Public Class FRM__HELP
                strUrl = strMainDir.Substring(0, strMainDir.Length - 15) & objResultWs.ToString()
                WebBrows.Navigate(strUrl)
             Else
-               ' The message is shown only on the first failure. After that, the flag stays False.
+               ' The message is shown only on the first failure. After that, the flag stays False
+               ' until GetMenu answers again.
                If bHelpOnlineExist Then
                   oApp.MsgBoxErr(oApp.Tr(Me, 129640272349013672, "Guida online non disponibile! Non è stato possibile raggiungere il WebService." + strErrWS))
                End If

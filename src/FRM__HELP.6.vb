@@ -117,7 +117,8 @@ Partial Public Class FRM__HELP
 
                 If RetObject Is Nothing Then
                     ' The error message appears only while bHelpOnlineExist is True. Because the
-                    ' flag is cleared just below, later failures exit without a message.
+                    ' flag is cleared just below, later failures exit without a message until
+                    ' GetMenu answers again.
                     If bHelpOnlineExist Then
                         oApp.MsgBoxErr(oApp.Tr(Me, 129640272705576172, "Guida online non disponibile! Non è stato possibile raggiungere il WebService." & strXML))
                     End If

@@ -22,24 +22,33 @@ Public Class OnlineTests
         Return "http://127.0.0.1:" & iPort & "/BusHelpWs/BusHelpWs.asmx"
     End Function
 
+    ''' <summary>Starts the service on a port, on a copy of the sample guide.</summary>
+    Private Shared Function Avvia(ByVal iPort As Integer) As Process
+        Dim strExe As String = Path.Combine(TestContext.CurrentContext.TestDirectory, "BusHelpWs.exe")
+        Dim oProc As Process = Process.Start(New ProcessStartInfo("mono", """" & strExe & """ " & iPort & " """ & Path.Combine(NuovaGuida(), "Help") & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.That(oProc.StandardOutput.ReadLine(), [Does].Contain("listening on " & Indirizzo(iPort)))
+        Return oProc
+    End Function
+
+    Private Shared Sub Ferma(ByVal oProc As Process)
+        If oProc Is Nothing Then Return
+        If Not oProc.HasExited Then oProc.Kill()
+        oProc.WaitForExit()
+        oProc.Dispose()
+    End Sub
+
     <OneTimeSetUp>
     Public Sub AvviaServer()
         Dim iPort As Integer = PortaLibera()
         strUrl = Indirizzo(iPort)
         strBase = "http://127.0.0.1:" & iPort & "/BusHelpWs"
-        Dim strExe As String = Path.Combine(TestContext.CurrentContext.TestDirectory, "BusHelpWs.exe")
-        oServer = Process.Start(New ProcessStartInfo("mono", """" & strExe & """ " & iPort & " """ & Path.Combine(NuovaGuida(), "Help") & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim strRiga As String = oServer.StandardOutput.ReadLine()
-        Assert.That(strRiga, [Does].Contain("listening on " & strUrl))
+        oServer = Avvia(iPort)
     End Sub
 
     <OneTimeTearDown>
     Public Sub FermaServer()
-        If oServer Is Nothing Then Return
-        If Not oServer.HasExited Then oServer.Kill()
-        oServer.WaitForExit()
-        oServer.Dispose()
+        Ferma(oServer)
     End Sub
 
     <SetUp>
@@ -183,8 +192,9 @@ Public Class OnlineTests
     End Sub
 
     <Test>
-    Public Sub ServizioSpento_MessaggioERitornoAlLocale()
-        Dim strSpento As String = Indirizzo(PortaLibera())
+    Public Sub ServizioSpento_MessaggioERitornoAlLocale_ERiscelto()
+        Dim iPort As Integer = PortaLibera()
+        Dim strSpento As String = Indirizzo(iPort)
         Dim frm As FRM__HELP = ApriOnline(oMenu, strSpento)
         Dim sb As Text.StringBuilder = Messaggio("cmdOk")
         Scegli(frm, "S")
@@ -193,6 +203,23 @@ Public Class OnlineTests
         Assert.That(frm.cbTipo.SelectedValue, [Is].EqualTo("N"))
         Assert.That(frm.WebBrows.Url.IsFile And Path.GetFileName(frm.WebBrows.Url.LocalPath) = "business.htm", [Is].True)
         Assert.That(frm.trContenuto.Nodes.Count, [Is].EqualTo(4))
+
+        ' The service is back on the same port: online can be chosen again.
+        Dim oRipreso As Process = Avvia(iPort)
+        Try
+            Scegli(frm, "S")
+            Assert.That({frm.trContenuto.Visible, frm.cmdHome.Visible, frm.pnFill.Visible}, [Is].All.True)
+            Assert.That(frm.WebBrows.Url.ToString, [Is].EqualTo("http://127.0.0.1:" & iPort & "/BusHelpWs/html/business.htm"))
+            Scegli(frm, "N")
+        Finally
+            Ferma(oRipreso)
+        End Try
+        ' And down again: the message again, and the local guide.
+        sb = Messaggio("cmdOk")
+        Scegli(frm, "S")
+        Assert.That(sb.ToString, [Does].StartWith("Guida online non disponibile!"))
+        Assert.That(frm.cbTipo.SelectedValue, [Is].EqualTo("N"))
+        Assert.That(frm.trContenuto.Visible, [Is].True)
     End Sub
 
     <Test>
