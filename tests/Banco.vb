@@ -118,6 +118,29 @@ Public Module Banco
                  End Sub)
     End Sub
 
+    ''' <summary>Answers Mono's print dialog with OK. The printing that this starts stops at its
+    ''' first event, where stampata runs, so no printer is needed.</summary>
+    Public Sub RispondiStampa(ByVal stampata As Action)
+        Rispondi(Function(f) TypeOf Dialogo(f) Is PrintDialog,
+                 Sub(f)
+                     Dim doc As Drawing.Printing.PrintDocument = CType(Dialogo(f), PrintDialog).Document
+                     Dim inizio As Drawing.Printing.PrintEventHandler = Nothing
+                     inizio = Sub(s, e)
+                                  e.Cancel = True
+                                  RemoveHandler doc.BeginPrint, inizio
+                                  stampata()
+                              End Sub
+                     AddHandler doc.BeginPrint, inizio
+                     CType(f.AcceptButton, Button).PerformClick()
+                 End Sub)
+    End Sub
+
+    ''' <summary>The common dialog (file, print) whose form Mono shows.</summary>
+    Private Function Dialogo(ByVal f As Form) As Object
+        Dim fi As Reflection.FieldInfo = f.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(fi Is Nothing, Nothing, fi.GetValue(f))
+    End Function
+
     Private Function Tutti(ByVal ctrl As Control) As List(Of Control)
         Dim lst As New List(Of Control)
         For Each c As Control In ctrl.Controls

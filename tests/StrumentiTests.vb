@@ -259,16 +259,11 @@ Public Class StrumentiTests
     Public Sub Stampa_PaginaEArgomentoConSottoargomenti()
         oMenu = NuovoMenu()
         Dim frm As FRM__HELP = Apri(oMenu)
-        Dim docStampa As Drawing.Printing.PrintDocument = Nothing
-        ' With no printer installed, Mono's preview reports it in a message box of its own first.
-        Rispondi(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) f.Close())
-        Rispondi(Of PrintPreviewDialog)(Sub(f)
-                                            docStampa = f.Document
-                                            f.Close()
-                                        End Sub)
+        Dim iStampe As Integer = 0
+        RispondiStampa(Sub() iStampe += 1)
         frm.cmdPrint.PerformClick()
         Attendi()
-        Assert.That(docStampa, [Is].Not.Null)
+        Assert.That(iStampe, [Is].EqualTo(1), "the page is handed to printing")
         Assert.That(frm.cmdPrintArgomento.Enabled, [Is].False)
         Dim node As TreeNode = frm.trContenuto.Nodes("argomenti.htm").Nodes("ordini.htm")
         frm.trContenuto.SelectedNode = node
@@ -280,12 +275,7 @@ Public Class StrumentiTests
                                    strMostrata = f.WebBrows.Url.LocalPath
                                    f.BeginInvoke(New Action(Sub() Premi(f, "cmdOk")))
                                End Sub)
-        Rispondi(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) f.Close())
-        docStampa = Nothing
-        Rispondi(Of PrintPreviewDialog)(Sub(f)
-                                            docStampa = f.Document
-                                            f.Close()
-                                        End Sub)
+        RispondiStampa(Sub() iStampe += 1)
         Rispondi(Of FRM__PRIN)(Sub(f) Premi(f, "cmdAnnulla"))
         frm.cmdPrintArgomento.PerformClick()
         Attendi()
@@ -294,7 +284,7 @@ Public Class StrumentiTests
         Dim strTesto As String = File.ReadAllText(strStampa)
         Assert.That(strTesto.IndexOf("Ordini clienti"), [Is].LessThan(strTesto.IndexOf("Evasione degli ordini")).And.GreaterThan(-1))
         Assert.That(File.Exists(Path.Combine(oMenu.App.Dir, "style_topic.css")), [Is].True)
-        Assert.That(docStampa, [Is].Not.Null)
+        Assert.That(iStampe, [Is].EqualTo(2), "the topic is handed to printing")
     End Sub
 
 End Class

@@ -147,11 +147,10 @@ Public Class NTSWebBrowser
         Return isHtml
     End Function
 
-    ''' <summary>Modal print preview of the page text.</summary>
+    ''' <summary>The print dialog for the page; the page text is printed when the user confirms.</summary>
     Public Sub ShowPrintDialog()
-        Using dlg As New PrintPreviewDialog
-            dlg.Document = mPrintDoc
-            dlg.ShowDialog(FindForm())
+        Using dlg As New PrintDialog With {.Document = mPrintDoc}
+            If dlg.ShowDialog(FindForm()) = DialogResult.OK Then Print()
         End Using
     End Sub
 
@@ -166,8 +165,15 @@ Public Class NTSWebBrowser
     Private Sub mPrintDoc_PrintPage(sender As Object, e As PrintPageEventArgs) Handles mPrintDoc.PrintPage
         Dim rest As String = Box.Text.Substring(Math.Min(mPrintPos, Box.Text.Length))
         Dim chars, lines As Integer
-        e.Graphics.MeasureString(rest, Box.Font, e.MarginBounds.Size, StringFormat.GenericDefault, chars, lines)
-        e.Graphics.DrawString(rest.Substring(0, chars), Box.Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+        ' Mono's printer graphics on CUPS place text in points (1/72 inch), not in the 1/100-inch
+        ' layout units, and clip it to a rectangle placed otherwise: scaled, and not clipped. They
+        ' also carry the scale on to the next page unless the state is restored.
+        Dim fmt As New StringFormat(StringFormat.GenericDefault) With {.FormatFlags = StringFormatFlags.NoClip}
+        Dim state As Drawing2D.GraphicsState = e.Graphics.Save()
+        If Not mPrintDoc.PrintController.IsPreview Then e.Graphics.ScaleTransform(0.72F, 0.72F)
+        e.Graphics.MeasureString(rest, Box.Font, e.MarginBounds.Size, fmt, chars, lines)
+        e.Graphics.DrawString(rest.Substring(0, chars), Box.Font, Brushes.Black, e.MarginBounds, fmt)
+        e.Graphics.Restore(state)
         mPrintPos += If(chars > 0, chars, rest.Length)
         e.HasMorePages = mPrintPos < Box.Text.Length
     End Sub
