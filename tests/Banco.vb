@@ -110,7 +110,7 @@ Public Module Banco
 
     ''' <summary>Answers Mono's file dialog: types the path into the file name box and presses Open.</summary>
     Public Sub RispondiFile(ByVal strFile As String)
-        Rispondi(Function(f) f.GetType.FullName.StartsWith("System.Windows.Forms.CommonDialog"),
+        Rispondi(Function(f) TypeOf Dialogo(f) Is FileDialog,
                  Sub(f)
                      Dim ctrls As List(Of Control) = Tutti(f)
                      ctrls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
