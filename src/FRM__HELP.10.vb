@@ -187,7 +187,7 @@ Partial Public Class FRM__HELP
             tbHhcHtm.Columns.Add("title", GetType(String))
             tbHhcHtm.Columns.Add("page", GetType(String))
 
-            Dim strHhc As String = New IO.StreamReader(strMainDir & "sommario.hhc", System.Text.Encoding.Default).ReadToEnd()
+            Dim strHhc As String = IO.File.ReadAllText(strMainDir & "sommario.hhc", System.Text.Encoding.Default)
             ' A three-letter extension pattern also matches longer extensions such as .html, so
             ' those pages are checked too.
             For Each strFile In IO.Directory.GetFiles(strMainDir & "html", "*.htm")
@@ -360,7 +360,7 @@ Partial Public Class FRM__HELP
                 ' text. A name counts as used if it appears anywhere, even inside a longer name
                 ' ("a.gif" is found in "banana.gif").
                 tbHhcHtm.WriteXml(oApp.AscDir & "\gifnotused.xml")
-                Dim Page As String = New IO.StreamReader(oApp.AscDir & "\gifnotused.xml", System.Text.Encoding.Default).ReadToEnd
+                Dim Page As String = IO.File.ReadAllText(oApp.AscDir & "\gifnotused.xml", System.Text.Encoding.Default)
                 Page = Page.ToLower
                 ' Only .gif and .jpg images are checked.
                 For Each strFile In IO.Directory.GetFiles(strMainDir & "images", "*.gif")

@@ -230,7 +230,7 @@ Partial Public Class FRM__HELP
                 NTSProcessStart(strPath, """/vers=" & strBusVer & """ ""/page=" & strLastHTM & """")
             End If
         Catch ex As Exception
-
+            Dim strOut As String = CLN__STD.GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
         End Try
     End Sub
 End Class

@@ -338,8 +338,8 @@ Partial Public Class FRM__HELP
                                 System.IO.File.Delete(oApp.RptDir.ToLower.Replace("\rpt", "\script") & "\" & "bn__help.nts")
                             Catch excError As Exception
                             End Try
+                            Dim cnHelp As SqlConnection = Nothing
                             Try
-                                Dim cnHelp As SqlConnection = Nothing
                                 Dim cmCOmando As SqlCommand = Nothing
 
                                 cnHelp = New SqlClient.SqlConnection(CType(oApp.DbAp, CLA__DBAS).Connect)
@@ -348,6 +348,7 @@ Partial Public Class FRM__HELP
                                 cmCOmando.ExecuteNonQuery()
                                 cnHelp.Close()
                             Catch excError As Exception
+                                If Not cnHelp Is Nothing Then cnHelp.Close()
                             End Try
                             Try
                                 Me.Close()

@@ -118,9 +118,9 @@ Partial Public Class FRM__HELP
    ''' first the title and then the page path, each holding value="...".
    ''' </summary>
    Public Overridable Sub Load_CaricaLocale()
+      Dim sr As StreamReader = Nothing
       Try
          Me.Cursor = Cursors.WaitCursor
-         Dim sr As StreamReader = Nothing
          Dim strLine As String = ""
          Dim strURL As String = ""
          Dim strHTML As String = ""
@@ -195,6 +195,7 @@ Partial Public Class FRM__HELP
          lbAvviso.Visible = False
       Catch ex As Exception
          Dim sErr = GestError(ex, Me, , oApp.InfoError, oApp.ErrorLogFile)
+         If Not sr Is Nothing Then sr.Close()
       Finally
          Me.Cursor = Cursors.Default
       End Try
@@ -487,6 +488,7 @@ Partial Public Class FRM__HELP
             End Try
             Dim sdWSDL As ServiceDescription
             sdWSDL = ServiceDescription.Read(xtr)
+            xtr.Close()
             Dim srv As Service
             Dim bFlagService As Boolean
             bFlagService = False

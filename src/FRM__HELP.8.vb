@@ -55,7 +55,9 @@ Partial Public Class FRM__HELP
         Try
             ' strTxt is ByRef, so the caller gets the text that was read even though this function
             ' is named for the backup.
-            strTxt = New StreamReader(WebBrows.DocumentStream, System.Text.Encoding.Default).ReadToEnd
+            Dim srDoc As New StreamReader(WebBrows.DocumentStream, System.Text.Encoding.Default)
+            strTxt = srDoc.ReadToEnd
+            srDoc.Close()
             ' Typographic quotes and the ellipsis become plain ASCII, and &nbsp; becomes a space.
             ' The backup is written with Encoding.Default, the system ANSI code page.
             strTxt = strTxt.Replace("‘", "'").Replace("’", "'").Replace("&nbsp;", " ").Replace("…", "...")
@@ -275,7 +277,7 @@ Partial Public Class FRM__HELP
     Public Overridable Sub ckItalic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ckItalic.CheckedChanged
         Try
             If ckItalic.Checked <> docHTML.queryCommandState("Italic") Then
-                Me.docHTML.execCommand("Italic", Me.ckBold.Checked)
+                Me.docHTML.execCommand("Italic", Me.ckItalic.Checked)
                 WebBrows.Document.Body.Focus()
             End If
         Catch ex As Exception
@@ -286,7 +288,7 @@ Partial Public Class FRM__HELP
     Public Overridable Sub ckUnderline_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ckUnderline.CheckedChanged
         Try
             If ckUnderline.Checked <> docHTML.queryCommandState("Underline") Then
-                Me.docHTML.execCommand("Underline", Me.ckBold.Checked)
+                Me.docHTML.execCommand("Underline", Me.ckUnderline.Checked)
                 WebBrows.Document.Body.Focus()
             End If
         Catch ex As Exception
@@ -326,12 +328,18 @@ Partial Public Class FRM__HELP
             Try
                 ' Each font name is drawn in its own face at 9 points. Some fonts have no Regular
                 ' style, and creating one then throws, so Bold and then Italic are tried.
-                e.Graphics.DrawString(e.Item.ToString, New Font(e.Item.ToString, 9), Brushes.Black, CType(e.Bounds, RectangleF))
+                Using fnt As New Font(e.Item.ToString, 9)
+                    e.Graphics.DrawString(e.Item.ToString, fnt, Brushes.Black, CType(e.Bounds, RectangleF))
+                End Using
             Catch ex As Exception
                 Try
-                    e.Graphics.DrawString(e.Item.ToString, New Font(e.Item.ToString, 9, FontStyle.Bold), Brushes.Black, CType(e.Bounds, RectangleF))
+                    Using fnt As New Font(e.Item.ToString, 9, FontStyle.Bold)
+                        e.Graphics.DrawString(e.Item.ToString, fnt, Brushes.Black, CType(e.Bounds, RectangleF))
+                    End Using
                 Catch ex1 As Exception
-                    e.Graphics.DrawString(e.Item.ToString, New Font(e.Item.ToString, 9, FontStyle.Italic), Brushes.Black, CType(e.Bounds, RectangleF))
+                    Using fnt As New Font(e.Item.ToString, 9, FontStyle.Italic)
+                        e.Graphics.DrawString(e.Item.ToString, fnt, Brushes.Black, CType(e.Bounds, RectangleF))
+                    End Using
                 End Try
             End Try
             ' Handled stops the default drawing from painting over this text.

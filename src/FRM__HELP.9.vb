@@ -12,7 +12,7 @@ Partial Public Class FRM__HELP
         Dim si_classe As Boolean
 
         Dim Sorgente As String
-        Dim s As StreamReader
+        Dim s As StreamReader = Nothing
 
         Dim slog_strMod_P As String = ""
 
@@ -608,6 +608,7 @@ Partial Public Class FRM__HELP
             ' Any failure in the outer block is handed to CLN__STD.GestError, and the method then
             ' returns False below.
             strMsgErr = CLN__STD.GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
+            If Not s Is Nothing Then s.Close()
 
         End Try
 
