@@ -138,7 +138,7 @@ Partial Public Class FRM__HELP
                                strIn.ToLower.Replace("\", "/").Contains("file:/") And _
                                strIn.ToLower.Replace("\", "/").Contains(".htm") Then
                             strIn = strIn.Replace("\", "/")
-                            If strIn.Contains("ampers07.htm#") Then
+                            If strIn.ToLower.Contains("ampers07.htm#") Then
                                 strIn = "<A href=""" & strIn.Substring(strIn.ToLower.IndexOf("/html/") + 6)
                             Else
                                 strIn = "<A href=""" & strIn.Substring(strIn.ToLower.IndexOf("/html/") + 6, strIn.ToLower.IndexOf(".htm") - (strIn.ToLower.IndexOf("/html/") + 6)) & ".htm"">"

@@ -74,10 +74,10 @@ Public Class EditTests
     Public Sub SalvaHTML_RiduzioneTagEAncoreData()
         ApriInEdit()
         CursoreDopo("<h4>Ordini clienti</h4>")
-        Testo(frm).SelectedText = "<H2 id=x>Capo</H2><div class=d>Uno</div><span style=x>due</span><font color=red>tre</font><ul type=disc><li class=a>voce</li></ul><a href=""file:///C:/guida/html/Fatture.HTM"">link</a>"
+        Testo(frm).SelectedText = "<H2 id=x>Capo</H2><div class=d>Uno</div><span style=x>due</span><font color=red>tre</font><ul type=disc><li class=a>voce</li></ul><a href=""file:///C:/guida/html/Fatture.HTM"">link</a><a href=""file:///C:/guida/html/ampers07.HTM#BN"">opz</a>"
         Assert.That(frm.SalvaHTML(), [Is].True)
         Dim strPagina As String = PaginaSuDisco()
-        Assert.That(strPagina, [Does].Contain("<A href=""Fatture.htm"">"), "a local link with an upper-case extension")
+        Assert.That(strPagina, [Does].Contain("<A href=""Fatture.htm"">").And.Contain("<A href=""ampers07.HTM#BN"">"), "local links with an upper-case extension")
         Assert.That(strPagina, [Does].Contain("<p>Capo</p>" & vbCrLf & "<br>Unoduetre<ul>" & vbCrLf & "<li>voce</li>"))
         Assert.That(strPagina, [Does].Not.Contain("<span").And.Not.Contain("<font color=red>").And.Not.Contain("<H2"))
         Assert.That(strPagina, [Does].Contain("<body lang=it topMargin=3>"))
