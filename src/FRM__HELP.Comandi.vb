@@ -30,7 +30,6 @@ Partial Public Class FRM__HELP
 
         Dim cw() As String = Nothing
         Dim strTmpName() As String
-        Dim strTmpUrl() As String
 
         Dim strPaginaRicerca As String = ""
 
@@ -90,16 +89,13 @@ Partial Public Class FRM__HELP
 
                 If objRow.Length > 0 Then
                     ReDim strTmpName(objRow.Length - 1)
-                    ReDim strTmpUrl(objRow.Length - 1)
-                    ' Arrays are reference types, so this makes strCercaUrl the same array as
-                    ' strTmpUrl. Filling strTmpUrl below therefore fills strCercaUrl, and each URL
-                    ' keeps the same index as its title in liTrova.
-                    strCercaUrl = strTmpUrl
+                    ' Each URL keeps the same index as its title in liTrova.
+                    ReDim strCercaUrl(objRow.Length - 1)
 
                     For Indice = 0 To objRow.Length - 1
 
                         strTmpName(Indice) = ReplaceText(objRow(Indice).Item("title").ToString)
-                        strTmpUrl(Indice) = objRow(Indice).Item("name").ToString
+                        strCercaUrl(Indice) = objRow(Indice).Item("name").ToString
 
                     Next
                     'Aggiungo campi alla lista
@@ -130,17 +126,15 @@ Partial Public Class FRM__HELP
                 Else
                     ' An empty reply means no results, so execution falls through to the "no
                     ' results" message.
-                    If Not CType(RetObject.ToString.Trim, String) = "" Then
+                    If Not RetObject.ToString.Trim = "" Then
 
                         cw = RetObject.ToString.Split("|"c)
 
                         If cw.Length > 0 Then
 
                             ReDim strTmpName(cw.Length - 1)
-                            ReDim strTmpUrl(cw.Length - 1)
-                            ' Same aliasing as the local search: strCercaUrl and strTmpUrl are one
-                            ' array, and index i holds the URL of list item i.
-                            strCercaUrl = strTmpUrl
+                            ' As in the local search, index i holds the URL of list item i.
+                            ReDim strCercaUrl(cw.Length - 1)
 
                             For Indice = 0 To cw.Length - 1
                                 ' Each reply entry is "title§url". The title is the text before §,
@@ -148,7 +142,7 @@ Partial Public Class FRM__HELP
                                 ' gives the title "Fatture". An entry without § raises an
                                 ' exception here, and the Catch reports it.
                                 strTmpName(Indice) = ReplaceText(cw(Indice)).Split("§"c)(0).TrimEnd()
-                                strTmpUrl(Indice) = ReplaceText(cw(Indice)).Split("§"c)(1)
+                                strCercaUrl(Indice) = ReplaceText(cw(Indice)).Split("§"c)(1)
                             Next
 
                             liTrova.Items.AddRange(strTmpName)

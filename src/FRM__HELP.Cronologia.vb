@@ -209,7 +209,6 @@ Partial Public Class FRM__HELP
         End Try
     End Sub
     Public Overridable Sub tsHelp_SelectedPageChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tsHelp.SelectedPageChanged
-        Dim n3 As TreeNode = Nothing
         Dim n2 As TreeNode = Nothing
         Dim n1 As TreeNode = Nothing
         Dim datNowT As Date = Now

@@ -122,12 +122,7 @@ Partial Public Class FRM__HELP
       Try
          Me.Cursor = Cursors.WaitCursor
          Dim strLine As String = ""
-         Dim strURL As String = ""
-         Dim strHTML As String = ""
-         Dim intIni As Integer = 0
-         Dim intLen As Integer = 0
          Dim nodCorr As TreeNode = Nothing
-         Dim nodPadre As TreeNode = Nothing
          Dim nodUltimo As TreeNode = Nothing
          If Not IO.File.Exists((strMainDir & "sommario.hhc")) Then
             lbAvviso.Visible = False
@@ -183,9 +178,7 @@ Partial Public Class FRM__HELP
                nodUltimo = nodCorr
             End If
             If strLine.IndexOf("</UL>") > -1 Then
-               If nodUltimo Is Nothing Then
-                  nodUltimo = Nothing
-               Else
+               If Not nodUltimo Is Nothing Then
                   nodUltimo = nodUltimo.Parent
                End If
             End If
@@ -209,12 +202,8 @@ Partial Public Class FRM__HELP
 
       Dim intCont As Integer = 0
       Dim strRisultato() As String
-      Dim strURL As String = ""
       Dim strHTML As String = ""
-      Dim intIni As Integer = 0
-      Dim intLen As Integer = 0
       Dim nodCorr As TreeNode = Nothing
-      Dim nodPadre As TreeNode = Nothing
 
 
       Dim nodUltimo As TreeNode = Nothing
@@ -283,9 +272,7 @@ Partial Public Class FRM__HELP
             End If
 
             If strHTML.IndexOf("</UL>") > -1 Then
-               If nodUltimo Is Nothing Then
-                  nodUltimo = Nothing
-               Else
+               If Not nodUltimo Is Nothing Then
                   nodUltimo = nodUltimo.Parent
                End If
             End If

@@ -68,7 +68,6 @@ Partial Public Class FRM__HELP
         Dim oTable As New DataTable
         Dim oTableF As New DataTable
         Dim oTableDimF As New DataTable
-        Dim iCont As Integer = 0
         Try
 
             oTable.Columns.Add("cod", GetType(String))

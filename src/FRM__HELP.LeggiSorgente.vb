@@ -19,13 +19,11 @@ Partial Public Class FRM__HELP
         Dim ArrComando() As String = Nothing
         Dim ArrMText() As String = Nothing
 
-        Dim slog_strBList As String = ""
         Dim slog_strMList As String = ""
         Dim slog_strSList As String = ""
         Dim slog_strTabP As String = ""
         Dim slog_strBCol As String = ""
         Dim slog_strMCol As String = ""
-        Dim slog_strGrid As String = ""
 
         Dim slog_strButt As String = ""
         Dim slog_strCheckB As String = ""
@@ -36,7 +34,6 @@ Partial Public Class FRM__HELP
         Dim slog_strTabP_01 As String = ""
 
         'NTSBarManager
-        Dim slog_strLines As String = ""
         Dim slog_strIts As String = ""
 
         'NTSGridControl
@@ -117,10 +114,6 @@ Partial Public Class FRM__HELP
                 ' the start of a longer one. The name is the text before " = New ...", so
                 ' "Me.tlbSalva = New SytaVan.NTSBarButtonItem" gives "tlbSalva".
                 If Sorgente.Contains("Me.") Then
-                    If Sorgente.Contains(" = New SytaVan.NTSBarManager") Then
-                        slog_strBList = slog_strBList + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarManager")).Replace("Me.", "").Trim + " "
-                    End If
-
                     If Sorgente.Contains(" = New SytaVan.NTSBarButtonItem") Then
                         slog_strMList = slog_strMList + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarButtonItem")).Replace("Me.", "").Trim + " "
                     End If
@@ -139,43 +132,32 @@ Partial Public Class FRM__HELP
 
                     If Sorgente.Contains(" = New SytaVan.NTSGridView") Then
                         slog_strMCol = slog_strMCol + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridView")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridView")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSButton") Then
                         slog_strButt = slog_strButt + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSButton")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSButton")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSCheckBox") Then
                         slog_strCheckB = slog_strCheckB + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSCheckBox")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSCheckBox")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSGroupBox") Then
                         slog_strGrpBox = slog_strGrpBox + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGroupBox")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGroupBox")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSLabel") Then
                         slog_strLabel = slog_strLabel + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSLabel")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSLabel")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSRadioButton") Then
                         slog_strRadioB = slog_strRadioB + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSRadioButton")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSRadioButton")).Replace("Me.", "").Trim
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSTabPage") Then
                         slog_strTabP_01 = slog_strTabP_01 + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSTabPage")).Replace("Me.", "").Trim + " "
-                        slog_strGrid = slog_strGrid + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSTabPage")).Replace("Me.", "").Trim
                     End If
 
-                End If
-
-                If Sorgente.Contains("New DevExpress.XtraBars.Bar() {Me.") Then
-                    slog_strLines = " " + Sorgente.Substring(Sorgente.IndexOf("New DevExpress.XtraBars.Bar() {Me.") + "New DevExpress.XtraBars.Bar() {Me.".Length).Replace("})", "").Replace(", ", ",").Replace("Me.", "").Trim.Replace(",", " ").Trim
                 End If
 
                 ' The names in each BarItem AddRange fix the order of the page's toolbar section.
@@ -204,8 +186,6 @@ Partial Public Class FRM__HELP
             ' is ever Nothing.
             ArrComando = slog_strIts.Trim.Split(" "c)
             ArrMText = slog_strCols.Trim.Split(" "c)
-
-            Dim ArrTest() As String = slog_strGrid.Trim.Split(" "c)
 
             Try
                 ' The second pass needs a fresh reader over the merged file. If the file cannot be
@@ -331,16 +311,6 @@ Partial Public Class FRM__HELP
 
                 mCodice = ""
                 mNome = ""
-
-                If Sorgente.Contains(".NTSSetParam(") Then
-                    If slog_strMCol.Trim.Length > 0 Then
-                        For Each str As String In slog_strMCol.Trim.Split(" "c)
-                            If Sorgente.Trim.ToLower.StartsWith(str.ToLower) Then
-                            End If
-                        Next
-
-                    End If
-                End If
 
                 ' Captions are read only from the "Sub InitializeComponent(" line up to the next
                 ' line containing "End Sub". The designer text comes first in the merged file, so
@@ -500,7 +470,6 @@ Partial Public Class FRM__HELP
 
             Dim strHtml As String = ""
 
-            strHtml = ""
             strHtml += "      <!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.01 Transitional//EN"" ""http://www.w3.org/TR/html4/loose.dtd"">" + vbCrLf
 
             strHtml += "<html>" + vbCrLf

@@ -71,13 +71,13 @@ Partial Public Class FRM__HELP
             End Try
             Try
                 fileEs = New FileInfo(Me.strLastPage)
-                Dim strPath As String = oApp.AscDir & "\help\" & Format("0", Now.Year.ToString).PadLeft(4, "0"c) & "\" _
-                                & Format("00", Now.Month.ToString).PadLeft(2, "0"c) & "\" _
-                                & Format("00", Now.Day.ToString).PadLeft(2, "0"c) & "\" _
-                                & Format("00", Now.Hour.ToString).PadLeft(2, "0"c) & "\" _
-                                & Format("00", Now.Minute.ToString).PadLeft(2, "0"c) & "\" _
-                                & Format("00", Now.Second.ToString).PadLeft(2, "0"c) & "\" _
-                                & fileEs.Name.Replace(fileEs.Extension, fileEs.Extension)
+                Dim strPath As String = oApp.AscDir & "\help\" & Now.Year.ToString("0000") & "\" _
+                                & Now.Month.ToString("00") & "\" _
+                                & Now.Day.ToString("00") & "\" _
+                                & Now.Hour.ToString("00") & "\" _
+                                & Now.Minute.ToString("00") & "\" _
+                                & Now.Second.ToString("00") & "\" _
+                                & fileEs.Name
                 ' CreateDirectory builds every missing level of the timestamped path in one call
                 ' and does nothing if it already exists.
                 Directory.CreateDirectory(IO.Path.GetDirectoryName(strPath))
@@ -141,7 +141,6 @@ Partial Public Class FRM__HELP
         Dim frm As FRM__HELE = Nothing
         Dim idp As CLE__CLDP
         Dim myRange As mshtml.IHTMLTxtRange
-        Dim strTxt As String, strTxt1 As String
 
         Try
             frm = NTSNewFormModal("FRM__HELE")
@@ -155,17 +154,13 @@ Partial Public Class FRM__HELP
             ' one.
             If idp.bPar1 Then
                 If idp.bPar2 Then
-                    strTxt = ""
                     ' The list has one empty item so the caret has a place to type the first
                     ' entry.
-                    strTxt = "<ul><li></li></ul>"
-                    myRange.pasteHTML(strTxt)
+                    myRange.pasteHTML("<ul><li></li></ul>")
                     myRange.collapse(False)
                     myRange.select()
                 Else
-                    strTxt1 = ""
-                    strTxt1 = "<ol><li></li></ol>"
-                    myRange.pasteHTML(strTxt1)
+                    myRange.pasteHTML("<ol><li></li></ol>")
                     myRange.collapse(False)
                     myRange.select()
                 End If
@@ -177,13 +172,11 @@ Partial Public Class FRM__HELP
 
     Public Overridable Sub cmdAcapo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAcapo.Click
         Dim myRange As mshtml.IHTMLTxtRange
-        Dim strTxt As String = ""
 
         Try
-            strTxt = "<br>"
             Try
                 myRange = docHTML.selection.createRange()
-                myRange.pasteHTML(strTxt)
+                myRange.pasteHTML("<br>")
                 myRange.collapse(False)
                 myRange.select()
             Catch ex As Exception
@@ -404,10 +397,6 @@ Partial Public Class FRM__HELP
     End Sub
 
     Public Overridable Sub CaricaOpzioni()
-        Dim srStream As StreamReader = Nothing, strTesto As String = "", strNome As String = ""
-        Dim strOpzione As String = "", iDepth As Integer = 0, i As Integer = 0
-        Dim tnRoot As TreeNode = Nothing, tnFolder1 As TreeNode = Nothing, tnFolder2 As TreeNode = Nothing
-
         Try
             ' The table is rebuilt on every call with three string columns. If the file is
             ' missing, the table stays empty but has its schema.
@@ -438,8 +427,7 @@ Partial Public Class FRM__HELP
                 NTSProcessStart(strEditor, lbPage.Text)
             Else
                 If oApp.MsgBoxInfoYesNo_DefYes("Il file attualmente in editing non esiste, vuoi provare a creare il file htm template da sorgente?") = DialogResult.Yes Then
-                    If Me.LeggiSorgente(oCallParams.strParam) Then
-                    End If
+                    Me.LeggiSorgente(oCallParams.strParam)
                 End If
             End If
         Catch ex As Exception

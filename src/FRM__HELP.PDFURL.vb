@@ -8,7 +8,6 @@ Partial Public Class FRM__HELP
         Dim nodoCorrente As System.Windows.Forms.TreeNode = Nothing
         Dim nodo As System.Windows.Forms.TreeNode
         Dim dtrHLP() As DataRow
-        Dim dtr As DataRow
 
         Try
             If trPDF.SelectedNode Is Nothing = False Then
@@ -27,8 +26,7 @@ Partial Public Class FRM__HELP
                 ' duplicates included.
                 dtrHLP = dttFilePDF.Select("percorso=" & CLN__STD.CStrSQL(trPDF.SelectedNode.Name))
                 For i As Integer = 0 To dtrHLP.Length - 1
-                    dtr = dtrHLP(i)
-                    dtr.Delete()
+                    dtrHLP(i).Delete()
                 Next
                 ' Commits the deletions so the removed rows are gone from the table before it is
                 ' saved.
@@ -194,14 +192,12 @@ Partial Public Class FRM__HELP
         Dim txtRange As mshtml.IHTMLTxtRange
         Try
 
-            Dim oEvent As CLE__EVNT = Nothing
-
             fq = NTSNewFormModal("FRM__HELO")
             cldp = New CLE__CLDP
             ' Cleared first, so text is pasted only when the dialog sets bPar1 and fills strPar1.
             cldp.bPar1 = False
 
-            fq.Init(oMenu, cldp, DittaCorrente, oEvent)
+            fq.Init(oMenu, cldp, DittaCorrente, Nothing)
             fq.ShowDialog()
 
             If cldp.bPar1 Then

@@ -290,7 +290,6 @@ Partial Public Class FRM__HELP
             ' space, so without these attributes the body would never be cleaned.
             strTmpFile = strTmpFile.Replace("<body><", "<body>" & vbCrLf & "<").Replace("></body>", ">" & vbCrLf & "</body>").Replace("<body>", "<body lang=it topMargin=3>")
             strTmpFile = strTmpFile.Replace("><LINK", ">" & vbCrLf & "<LINK")
-            strTmpFile = strTmpFile.Replace("><LINK", ">" & vbCrLf & "<LINK")
             ' Tabs are removed everywhere, including inside pre, code and script blocks.
             strTmpFile = strTmpFile.Replace(vbTab, "")
 

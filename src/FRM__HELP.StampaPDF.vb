@@ -354,7 +354,6 @@ Partial Public Class FRM__HELP
 
     Public Overridable Sub CaricaPDF()
         Dim nodoPadre As TreeNode = Nothing
-        Dim nodoCurrent As TreeNode = Nothing
         Dim rowPDF As DataRow
         Try
             trPDF.Nodes.Clear()
