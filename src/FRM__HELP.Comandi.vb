@@ -25,7 +25,7 @@ Partial Public Class FRM__HELP
     '-------------------------------------------------------------------------------------
     Public Overridable Sub cmdCerca_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCerca.Click
         Dim objRow() As DataRow
-        Dim strTrova As String
+        Dim strErr As String
         Dim Indice As Integer
 
         Dim cw() As String = Nothing
@@ -43,7 +43,7 @@ Partial Public Class FRM__HELP
         aParam(0) = strBusVer 'VERSIONE_SISTEMA
         aParam(1) = strBusKey  'PAROLA CHIAVE
 
-        Dim strXML As String = ""
+        Dim strErrWS As String = ""
 
         Try
             ' Blank input leaves before the wait cursor is set.
@@ -107,16 +107,16 @@ Partial Public Class FRM__HELP
                 aParam(2) = IIf(ckTitoli.Checked, "S", "N").ToString
                 aParam(3) = edTrova.Text.Trim
 
-                ' strXML receives error detail, which is appended to the message when the call
+                ' strErrWS receives error detail, which is appended to the message when the call
                 ' returns Nothing.
-                RetObject = CallWebService(strMainDir + "?WSDL", "BusHelpWs", "BusHelpWs", "Trova", aParam, strXML)
+                RetObject = CallWebService(strMainDir + "?WSDL", "BusHelpWs", "BusHelpWs", "Trova", aParam, strErrWS)
 
                 If RetObject Is Nothing Then
                     ' The error message appears only while bHelpOnlineExist is True. Because the
                     ' flag is cleared just below, later failures exit without a message until
                     ' GetMenu answers again.
                     If bHelpOnlineExist Then
-                        oApp.MsgBoxErr(oApp.Tr(Me, 129640272705576172, "Guida online non disponibile! Non è stato possibile raggiungere il WebService." & strXML))
+                        oApp.MsgBoxErr(oApp.Tr(Me, 129640272705576172, "Guida online non disponibile! Non è stato possibile raggiungere il WebService." & strErrWS))
                     End If
 
                     bHelpOnlineExist = False
@@ -156,7 +156,7 @@ Partial Public Class FRM__HELP
             End If
 
         Catch objError As Exception
-            strTrova = CLN__STD.GestError(objError, Me)
+            strErr = CLN__STD.GestError(objError, Me)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -166,6 +166,7 @@ Partial Public Class FRM__HELP
     '---------------------------------------------------------
     Public Overridable Sub cmdHome_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdHome.Click
         Dim strStartPage As String
+        Dim strErr As String
         Const strNameFile As String = "business.htm"
         Try
 
@@ -181,42 +182,42 @@ Partial Public Class FRM__HELP
             trContenuto.CollapseAll()
 
         Catch objError As Exception
-            strStartPage = CLN__STD.GestError(objError, Me)
+            strErr = CLN__STD.GestError(objError, Me)
         End Try
     End Sub
 
     ' Torna indietro nell'esplora risorse interno
     '---------------------------------------------------------
     Public Overridable Sub cmdPrec_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrec.Click
-        Dim strPrecedente As String
+        Dim strErr As String
         Try
             WebBrows.GoBack()
         Catch objError As Exception
-            strPrecedente = CLN__STD.GestError(objError, Me)
+            strErr = CLN__STD.GestError(objError, Me)
         End Try
     End Sub
 
     ' Torna avanti nell'esplora risorse interno
     '---------------------------------------------------------
     Public Overridable Sub cmdSuc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSuc.Click
-        Dim strSuccessiva As String
+        Dim strErr As String
         Try
             WebBrows.GoForward()
         Catch objError As Exception
-            strSuccessiva = CLN__STD.GestError(objError, Me)
+            strErr = CLN__STD.GestError(objError, Me)
         End Try
     End Sub
 
     ' Stampa pagina html
     '-----------------------------------------------------------------
     Public Overridable Sub cmdPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrint.Click
-        Dim strStampa As String
+        Dim strErr As String
         Try
 
             WebBrows.ShowPrintDialog()
 
         Catch objError As Exception
-            strStampa = CLN__STD.GestError(objError, Me)
+            strErr = CLN__STD.GestError(objError, Me)
         End Try
     End Sub
 

@@ -118,9 +118,9 @@ Partial Public Class FRM__HELP
                 ElseIf strApp = "bsModExtBNF" Then
                     tmpRet = tmpRet & "BUSNET Frame, "
                 ElseIf strApp = "bsModExtDWH" Then
-                    ' bsModExtAll is recognised but adds no name to the list.
                     tmpRet = tmpRet & "Datawarehouse, "
                 ElseIf strApp = "bsModExtAll" Then
+                    ' bsModExtAll is recognised but adds no name to the list.
 
                 ElseIf strApp = "bsModSupIPL" Then
                     tmpRet = tmpRet & "Inventari su palmare, "

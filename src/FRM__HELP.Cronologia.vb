@@ -189,21 +189,21 @@ Partial Public Class FRM__HELP
         End Try
     End Sub
     Public Overridable Sub SaveCronologia()
-        Dim strAllTime As String = ""
+        Dim strCronologia As String = ""
         Dim myRow As DataRow
         Try
             If dttCronologia.Rows.Count > 0 Then
                 ' Saved newest first. An empty table saves an empty string, which LeggiCronologia
                 ' reads back as no history.
                 For Each myRow In dttCronologia.Select("", "time desc")
-                    If strAllTime = "" Then
-                        strAllTime = myRow.Item("time").ToString & myRow.Item("title").ToString & myRow.Item("url").ToString
+                    If strCronologia = "" Then
+                        strCronologia = myRow.Item("time").ToString & myRow.Item("title").ToString & myRow.Item("url").ToString
                     Else
-                        strAllTime = strAllTime & "§" & myRow.Item("time").ToString & myRow.Item("title").ToString & myRow.Item("url").ToString
+                        strCronologia = strCronologia & "§" & myRow.Item("time").ToString & myRow.Item("title").ToString & myRow.Item("url").ToString
                     End If
                 Next
             End If
-            oMenu.SaveSettingBus("BS--HELP", "RECENT", "CRONOLOGIA", oApp.User.Nome, strAllTime, " ", "...", "...", "...")
+            oMenu.SaveSettingBus("BS--HELP", "RECENT", "CRONOLOGIA", oApp.User.Nome, strCronologia, " ", "...", "...", "...")
         Catch ex As Exception
             Dim strMsg As String = GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
         End Try

@@ -339,12 +339,12 @@ Partial Public Class FRM__HELP
                             End Try
                             Dim cnHelp As SqlConnection = Nothing
                             Try
-                                Dim cmCOmando As SqlCommand = Nothing
+                                Dim cmComando As SqlCommand = Nothing
 
                                 cnHelp = New SqlClient.SqlConnection(CType(oApp.DbAp, CLA__DBAS).Connect)
-                                cmCOmando = New SqlClient.SqlCommand("DELETE FROM uiconf WHERE ui_child = 'BN__HELP' AND ui_form = 'FRM__HELP'", cnHelp)
-                                cmCOmando.Connection.Open()
-                                cmCOmando.ExecuteNonQuery()
+                                cmComando = New SqlClient.SqlCommand("DELETE FROM uiconf WHERE ui_child = 'BN__HELP' AND ui_form = 'FRM__HELP'", cnHelp)
+                                cmComando.Connection.Open()
+                                cmComando.ExecuteNonQuery()
                                 cnHelp.Close()
                             Catch excError As Exception
                                 If Not cnHelp Is Nothing Then cnHelp.Close()

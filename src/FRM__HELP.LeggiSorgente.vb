@@ -9,7 +9,7 @@ Partial Public Class FRM__HELP
     ''' after any other error.
     ''' </summary>
     Public Overridable Function LeggiSorgente(ByVal strPage As String) As Boolean
-        Dim si_classe As Boolean
+        Dim bInitializeComponent As Boolean
 
         Dim Sorgente As String
         Dim s As StreamReader = Nothing
@@ -19,11 +19,11 @@ Partial Public Class FRM__HELP
         Dim ArrComando() As String = Nothing
         Dim ArrMText() As String = Nothing
 
-        Dim slog_strMList As String = ""
-        Dim slog_strSList As String = ""
-        Dim slog_strTabP As String = ""
-        Dim slog_strBCol As String = ""
-        Dim slog_strMCol As String = ""
+        Dim slog_strBarButt As String = ""
+        Dim slog_strBarMenu As String = ""
+        Dim slog_strBarSub As String = ""
+        Dim slog_strGridCol As String = ""
+        Dim slog_strGridView As String = ""
 
         Dim slog_strButt As String = ""
         Dim slog_strCheckB As String = ""
@@ -31,7 +31,7 @@ Partial Public Class FRM__HELP
         Dim slog_strLabel As String = ""
         Dim slog_strRadioB As String = ""
 
-        Dim slog_strTabP_01 As String = ""
+        Dim slog_strTabP As String = ""
 
         'NTSBarManager
         Dim slog_strIts As String = ""
@@ -39,7 +39,7 @@ Partial Public Class FRM__HELP
         'NTSGridControl
         Dim slog_strCols As String = ""
 
-        Dim slog_strCltrl_01 As String
+        Dim slog_strCtrlHtml As String
 
         Dim richFunct As String = ""
         Dim richF_Delte As String = ""
@@ -115,23 +115,23 @@ Partial Public Class FRM__HELP
                 ' "Me.tlbSalva = New SytaVan.NTSBarButtonItem" gives "tlbSalva".
                 If Sorgente.Contains("Me.") Then
                     If Sorgente.Contains(" = New SytaVan.NTSBarButtonItem") Then
-                        slog_strMList = slog_strMList + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarButtonItem")).Replace("Me.", "").Trim + " "
+                        slog_strBarButt = slog_strBarButt + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarButtonItem")).Replace("Me.", "").Trim + " "
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSBarMenuItem") Then
-                        slog_strSList = slog_strSList + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarMenuItem")).Replace("Me.", "").Trim + " "
+                        slog_strBarMenu = slog_strBarMenu + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarMenuItem")).Replace("Me.", "").Trim + " "
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSBarSubItem") Then
-                        slog_strTabP = slog_strTabP + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarSubItem")).Replace("Me.", "").Trim + " "
+                        slog_strBarSub = slog_strBarSub + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSBarSubItem")).Replace("Me.", "").Trim + " "
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSGridColumn") Then
-                        slog_strBCol = slog_strBCol + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridColumn")).Replace("Me.", "").Trim + " "
+                        slog_strGridCol = slog_strGridCol + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridColumn")).Replace("Me.", "").Trim + " "
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSGridView") Then
-                        slog_strMCol = slog_strMCol + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridView")).Replace("Me.", "").Trim + " "
+                        slog_strGridView = slog_strGridView + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSGridView")).Replace("Me.", "").Trim + " "
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSButton") Then
@@ -155,7 +155,7 @@ Partial Public Class FRM__HELP
                     End If
 
                     If Sorgente.Contains(" = New SytaVan.NTSTabPage") Then
-                        slog_strTabP_01 = slog_strTabP_01 + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSTabPage")).Replace("Me.", "").Trim + " "
+                        slog_strTabP = slog_strTabP + " " + Sorgente.Substring(0, Sorgente.IndexOf(" = New SytaVan.NTSTabPage")).Replace("Me.", "").Trim + " "
                     End If
 
                 End If
@@ -207,11 +207,11 @@ Partial Public Class FRM__HELP
 
                 Dim mType As String = "NTSBarButtonItem"
 
-                If slog_strSList.Contains(" " + var + " ") Then
+                If slog_strBarMenu.Contains(" " + var + " ") Then
                     mType = "NTSBarMenuItem"
                 End If
 
-                If slog_strTabP.Contains(" " + var + " ") Then
+                If slog_strBarSub.Contains(" " + var + " ") Then
                     mType = "NTSBarSubItem"
                 End If
 
@@ -290,12 +290,12 @@ Partial Public Class FRM__HELP
             s.Close()
             s.Dispose()
 
-            si_classe = False
+            bInitializeComponent = False
 
             Dim mCodice As String = ""
             Dim mNome As String = ""
-            slog_strCltrl_01 = ""
-            Dim si_Model As String = ""
+            slog_strCtrlHtml = ""
+            Dim strTitoloForm As String = ""
 
             Try
                 ' The third pass reopens the merged file in the same way and returns False if it
@@ -316,13 +316,13 @@ Partial Public Class FRM__HELP
                 ' line containing "End Sub". The designer text comes first in the merged file, so
                 ' this is the designer's InitializeComponent.
                 If Sorgente.Contains("Sub InitializeComponent(") Then
-                    si_classe = True
+                    bInitializeComponent = True
                 End If
 
-                If si_classe Then
+                If bInitializeComponent Then
 
                     If Sorgente.Contains("End Sub") Then
-                        si_classe = False
+                        bInitializeComponent = False
                     End If
 
                     If Sorgente.Contains("Me.") Then
@@ -352,13 +352,13 @@ Partial Public Class FRM__HELP
                         ' passes the ".Text = " test above and gives mCodice "Me", which matches
                         ' none of the name lists.
                         If Sorgente.Contains("Me.Text = ") Then
-                            si_Model = Sorgente.Substring(Sorgente.IndexOf("=") + 1).Trim.Replace("""", "")
+                            strTitoloForm = Sorgente.Substring(Sorgente.IndexOf("=") + 1).Trim.Replace("""", "")
                         End If
 
                         ' Each anchor is named after the control, so a link can point to
                         ' #controlName. Toolbar and grid entries keep their AddRange order in
                         ' ArrComando and ArrMText. All other controls are appended to
-                        ' slog_strCltrl_01 in the order their captions appear in
+                        ' slog_strCtrlHtml in the order their captions appear in
                         ' InitializeComponent.
                         If mCodice <> "" Then
 
@@ -372,7 +372,7 @@ Partial Public Class FRM__HELP
 
                             '--------------------------------
 
-                            If slog_strSList.Contains(" " + mCodice + " ") Then
+                            If slog_strBarMenu.Contains(" " + mCodice + " ") Then
                                 ' Menu items become list entries, button items become bold
                                 ' paragraphs and sub-items are underlined. Every entry equal to
                                 ' mCodice is replaced, not only the first.
@@ -385,7 +385,7 @@ Partial Public Class FRM__HELP
 
                             '--------------------------------
 
-                            If slog_strMList.Contains(" " + mCodice + " ") Then
+                            If slog_strBarButt.Contains(" " + mCodice + " ") Then
                                 For intCont = 0 To ArrComando.Length - 1
                                     If ArrComando(intCont) = mCodice Then
                                         ArrComando(intCont) = "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome + "</a></b></p>"
@@ -395,7 +395,7 @@ Partial Public Class FRM__HELP
 
                             '--------------------------------
 
-                            If slog_strTabP.Contains(" " + mCodice + " ") Then
+                            If slog_strBarSub.Contains(" " + mCodice + " ") Then
                                 For intCont = 0 To ArrComando.Length - 1
                                     If ArrComando(intCont) = mCodice Then
                                         ArrComando(intCont) = "<p><b class=""nomecampo""><u><a name=""" + mCodice + """>" + mNome + "</a></u></b></p>"
@@ -405,7 +405,7 @@ Partial Public Class FRM__HELP
 
                             '--------------------------------
 
-                            If slog_strMCol.Contains(" " + mCodice + " ") Then
+                            If slog_strGridView.Contains(" " + mCodice + " ") Then
                                 ' Grid views get underlined italic headings and columns get plain
                                 ' bold, so each view heading stands above its own columns in the
                                 ' page.
@@ -418,7 +418,7 @@ Partial Public Class FRM__HELP
 
                             '--------------------------------
 
-                            If slog_strBCol.Contains(" " + mCodice + " ") Then
+                            If slog_strGridCol.Contains(" " + mCodice + " ") Then
                                 For intCont = 0 To ArrMText.Length - 1
                                     If ArrMText(intCont) = mCodice Then
                                         ArrMText(intCont) = "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome + "</a></b></p>"
@@ -432,27 +432,27 @@ Partial Public Class FRM__HELP
                                 ' "&" is removed from button, check box, radio button and tab page
                                 ' captions because it marks the Windows Forms access key. Group
                                 ' box and label captions keep it.
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
                             End If
 
                             If slog_strCheckB.Contains(" " + mCodice + " ") Then
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
                             End If
 
                             If slog_strGrpBox.Contains(" " + mCodice + " ") Then
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><u><a name=""" + mCodice + """>" + mNome + "</a></u></b></p>"
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><u><a name=""" + mCodice + """>" + mNome + "</a></u></b></p>"
                             End If
 
                             If slog_strLabel.Contains(" " + mCodice + " ") Then
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome + "</a></b></p>"
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome + "</a></b></p>"
                             End If
 
                             If slog_strRadioB.Contains(" " + mCodice + " ") Then
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></b></p>"
                             End If
 
-                            If slog_strTabP_01.Contains(" " + mCodice + " ") Then
-                                slog_strCltrl_01 = slog_strCltrl_01 + "<p><b class=""nomecampo""><u><i><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></i></u></b></p>"
+                            If slog_strTabP.Contains(" " + mCodice + " ") Then
+                                slog_strCtrlHtml = slog_strCtrlHtml + "<p><b class=""nomecampo""><u><i><a name=""" + mCodice + """>" + mNome.Replace("&", "") + "</a></i></u></b></p>"
                             End If
                         End If
                     End If
@@ -463,10 +463,10 @@ Partial Public Class FRM__HELP
 
             s.Close()
 
-            ' The form title must not be empty. Substring(0, 1) on an empty si_Model throws, the
+            ' The form title must not be empty. Substring(0, 1) on an empty strTitoloForm throws, the
             ' outer Catch takes over, and the method returns False without writing a page. For
             ' example, "ANAGRAFICA CLIENTI" becomes "Anagrafica clienti".
-            si_Model = si_Model.Substring(0, 1).ToUpper + si_Model.Substring(1).ToLower
+            strTitoloForm = strTitoloForm.Substring(0, 1).ToUpper + strTitoloForm.Substring(1).ToLower
 
             Dim strHtml As String = ""
 
@@ -478,7 +478,7 @@ Partial Public Class FRM__HELP
 
             strHtml += "  <meta http-equiv=""Content-Type"" content=""text/html; charset=iso-8859-1"">" + vbCrLf
 
-            strHtml += "  <title>" + si_Model + "</title>" + vbCrLf
+            strHtml += "  <title>" + strTitoloForm + "</title>" + vbCrLf
 
             strHtml += "  <link rel=""stylesheet"" type=""text/css"" href=""style_topic.css"">" + vbCrLf
 
@@ -504,7 +504,7 @@ Partial Public Class FRM__HELP
             strHtml += "      class=calone border=0 alt="""" src=""../images/help_ntslogo.gif""></A> " + vbCrLf
             strHtml += "  </TD></TR></TBODY></TABLE>" + vbCrLf
 
-            strHtml += "  <h4>" + si_Model + "</h4>" + vbCrLf
+            strHtml += "  <h4>" + strTitoloForm + "</h4>" + vbCrLf
 
             ' For "xxab--cd" this prints BNAB__CD.DLL. The image line below uses the lowercase
             ' form, help_bnab__cd_01.gif.
@@ -532,7 +532,7 @@ Partial Public Class FRM__HELP
 
             ' Adds a line break after each paragraph, so the page source holds one control per
             ' line.
-            strHtml += slog_strCltrl_01.Replace("</p>", "</p>" + vbCrLf)
+            strHtml += slog_strCtrlHtml.Replace("</p>", "</p>" + vbCrLf)
 
             If Not ArrMText Is Nothing Then
                 For intCont = 0 To ArrMText.Length - 1

@@ -187,18 +187,18 @@ Partial Public Class FRM__HELP
     End Sub
 
     Public Overridable Sub cmdListaNum_Click(sender As System.Object, e As System.EventArgs) Handles cmdListaNum.Click
-        Dim fq As FRM__HELO = Nothing
+        Dim frm As FRM__HELO = Nothing
         Dim cldp As CLE__CLDP
         Dim txtRange As mshtml.IHTMLTxtRange
         Try
 
-            fq = NTSNewFormModal("FRM__HELO")
+            frm = NTSNewFormModal("FRM__HELO")
             cldp = New CLE__CLDP
             ' Cleared first, so text is pasted only when the dialog sets bPar1 and fills strPar1.
             cldp.bPar1 = False
 
-            fq.Init(oMenu, cldp, DittaCorrente, Nothing)
-            fq.ShowDialog()
+            frm.Init(oMenu, cldp, DittaCorrente, Nothing)
+            frm.ShowDialog()
 
             If cldp.bPar1 Then
                 txtRange = docHTML.selection.createRange

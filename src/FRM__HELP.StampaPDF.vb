@@ -353,7 +353,7 @@ Partial Public Class FRM__HELP
     End Function
 
     Public Overridable Sub CaricaPDF()
-        Dim nodoPadre As TreeNode = Nothing
+        Dim nodoPDF As TreeNode = Nothing
         Dim rowPDF As DataRow
         Try
             trPDF.Nodes.Clear()
@@ -362,13 +362,13 @@ Partial Public Class FRM__HELP
                 ' Nodes are sorted by file name, and the Name holds the full path that the open,
                 ' view and select code rely on.
                 For Each rowPDF In dttFilePDF.Select("", "NomePDF asc")
-                    nodoPadre = New TreeNode
+                    nodoPDF = New TreeNode
                     ' Drops the last four characters, the ".pdf" extension, e.g. "Manuale.pdf"
                     ' shows as "Manuale".
-                    nodoPadre.Text = rowPDF.Item("NomePDF").ToString.Trim.Substring(0, rowPDF.Item("NomePDF").ToString.Trim.Length - 4)
-                    nodoPadre.Tag = "pdf"
-                    nodoPadre.Name = rowPDF.Item("percorso").ToString
-                    trPDF.Nodes.Add(nodoPadre)
+                    nodoPDF.Text = rowPDF.Item("NomePDF").ToString.Trim.Substring(0, rowPDF.Item("NomePDF").ToString.Trim.Length - 4)
+                    nodoPDF.Tag = "pdf"
+                    nodoPDF.Name = rowPDF.Item("percorso").ToString
+                    trPDF.Nodes.Add(nodoPDF)
                 Next
             End If
         Catch Err As Exception
