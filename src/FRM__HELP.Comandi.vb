@@ -283,7 +283,7 @@ Partial Public Class FRM__HELP
         Try
 
             'Visualizzo pagina di ricerca
-            Me.tsHelp.SelectedTabPageIndex = 1
+            Me.tsHelp.SelectedTabPage = Me.TabPage2
 
             edTrova.Focus()
 

@@ -205,7 +205,7 @@ Partial Public Class FRM__HELP
 
             strBusKey = oApp.ActKey.Matricola.ToString
 
-            tsHelp.SelectedTabPageIndex = 0
+            tsHelp.SelectedTabPage = TabPage0
 
             cmdPrec.Enabled = False
             cmdSuc.Enabled = False

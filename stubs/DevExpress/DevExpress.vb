@@ -383,15 +383,6 @@ Namespace DevExpress.XtraTab
             End Set
         End Property
 
-        Public Property SelectedTabPageIndex As Integer
-            Get
-                Return SelectedIndex
-            End Get
-            Set(ByVal value As Integer)
-                SelectedIndex = value
-            End Set
-        End Property
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
             bInit = True
         End Sub
