@@ -340,14 +340,14 @@ Partial Public Class FRM__HELP
                                 ' from the <h4> each time, so running it again gives the same
                                 ' result.
                                 Dim SubTitle As String = Page.Substring(Pos2, Len2).Trim()
-                                Dim srFile2 As System.IO.StreamWriter = Nothing
+                                Dim swFile As System.IO.StreamWriter = Nothing
                                 ' Opening the writer truncates the file. The text to write is
                                 ' already in Page.
-                                srFile2 = New IO.StreamWriter(.Item("name").ToString, False, System.Text.Encoding.Default)
+                                swFile = New IO.StreamWriter(.Item("name").ToString, False, System.Text.Encoding.Default)
                                 Page = Page.Replace(Title, ("<title> " & .Item("tipoGAoAM").ToString & " " & SubTitle).Replace(vbCrLf, ""))
-                                srFile2.Write(Page)
-                                srFile2.Close()
-                                srFile2.Dispose()
+                                swFile.Write(Page)
+                                swFile.Close()
+                                swFile.Dispose()
                             End If
                         End If
                     End With

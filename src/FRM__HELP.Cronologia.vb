@@ -100,25 +100,25 @@ Partial Public Class FRM__HELP
         End Try
     End Sub
     Public Overridable Sub AutoRecents()
-        Dim strOpen As String = ""
+        Dim strRicerca As String = ""
         Dim strTime As String = ""
         Dim datNow As Date = Now
         Try
-            strOpen = edTrova.Text.Trim.ToLower
+            strRicerca = edTrova.Text.Trim.ToLower
             ' This stamp is not zero-padded, so its length varies with the date and time.
             strTime = datNow.Year.ToString & datNow.Month.ToString & datNow.Day.ToString & datNow.Hour.ToString & datNow.Minute.ToString & datNow.Second.ToString & Format(datNow.Millisecond, "000")
-            strOpen = CStrSQL(strOpen)
+            strRicerca = CStrSQL(strRicerca)
             ' Drops the delimiters CStrSQL puts around the value, as in the Select filters below,
             ' so only the escaped text is saved as the suggestion.
-            strOpen = strOpen.Substring(1, strOpen.Length - 2)
-            oMenu.SaveSettingBus("BS--HELP", "RECENT", oApp.User.Nome.ToLower, strOpen, strTime, " ", "...", "...", "...")
+            strRicerca = strRicerca.Substring(1, strRicerca.Length - 2)
+            oMenu.SaveSettingBus("BS--HELP", "RECENT", oApp.User.Nome.ToLower, strRicerca, strTime, " ", "...", "...", "...")
         Catch ex As Exception
             Dim strMsg As String = GestError(ex, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
         End Try
     End Sub
     Public Overridable Function LeggiCronologia() As Boolean
         Try
-            Dim strOpen As String
+            Dim strCronologia As String
             Dim strRiga As String
             ' The table is rebuilt here; the insert, save and tree methods expect it to exist and
             ' fail into the error handler otherwise.
@@ -127,12 +127,12 @@ Partial Public Class FRM__HELP
             dttCronologia.Columns.Add("time", GetType(String))
             dttCronologia.Columns.Add("title", GetType(String))
             dttCronologia.Columns.Add("url", GetType(String))
-            strOpen = oMenu.GetSettingBus("BS--HELP", "RECENT", "CRONOLOGIA", oApp.User.Nome, "", " ", "")
-            If strOpen.Trim <> "" Then
+            strCronologia = oMenu.GetSettingBus("BS--HELP", "RECENT", "CRONOLOGIA", oApp.User.Nome, "", " ", "")
+            If strCronologia.Trim <> "" Then
                 ' Records are joined with "§", so neither a title nor a URL may contain that
                 ' character or the split cuts a record in two.
-                If strOpen.Contains("§") Then
-                    Dim strDati() As String = strOpen.Split(New Char() {"§"c})
+                If strCronologia.Contains("§") Then
+                    Dim strDati() As String = strCronologia.Split(New Char() {"§"c})
                     Dim ir As Integer
                     For ir = 0 To strDati.Length - 1
                         strRiga = strDati(ir)
@@ -143,7 +143,7 @@ Partial Public Class FRM__HELP
                     Next
                 Else
                     ' A single record is stored with no separator, so it is parsed directly.
-                    dttCronologia.Rows.Add(strOpen.Substring(0, 17), strOpen.Substring(17, 50), strOpen.Substring(67, strOpen.Length - 67))
+                    dttCronologia.Rows.Add(strCronologia.Substring(0, 17), strCronologia.Substring(17, 50), strCronologia.Substring(67, strCronologia.Length - 67))
                 End If
             End If
             Return True

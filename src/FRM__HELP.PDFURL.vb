@@ -5,7 +5,7 @@ Partial Public Class FRM__HELP
 
     Public Overridable Sub cmdRimuoviPDF_Click(sender As System.Object, e As System.EventArgs) Handles cmdRimuoviPDF.Click
         Dim strPercorso As String
-        Dim nodoCorrente As System.Windows.Forms.TreeNode = Nothing
+        Dim nodoPrecedente As System.Windows.Forms.TreeNode = Nothing
         Dim nodo As System.Windows.Forms.TreeNode
         Dim dtrHLP() As DataRow
 
@@ -13,13 +13,13 @@ Partial Public Class FRM__HELP
             If trPDF.SelectedNode Is Nothing = False Then
                 strPercorso = trPDF.SelectedNode.Name
 
-                ' Leaves nodoCorrente on the node just before the selected one, or Nothing when
+                ' Leaves nodoPrecedente on the node just before the selected one, or Nothing when
                 ' the selected node is first, so that a neighbour can be reselected after removal.
                 For Each nodo In trPDF.Nodes
                     If nodo.Name.ToUpper = strPercorso.ToUpper Then
                         Exit For
                     End If
-                    nodoCorrente = nodo
+                    nodoPrecedente = nodo
                 Next
 
                 ' CStrSQL quotes the name for the filter, and every row with that path is deleted,
@@ -38,11 +38,11 @@ Partial Public Class FRM__HELP
 
                 ' The neighbour is looked up again by name among the reloaded nodes,
                 ' case-insensitively.
-                If nodoCorrente Is Nothing = False Then
+                If nodoPrecedente Is Nothing = False Then
                     For Each nodo In trPDF.Nodes
-                        If nodo.Name.ToUpper = nodoCorrente.Name.ToUpper Then
+                        If nodo.Name.ToUpper = nodoPrecedente.Name.ToUpper Then
                             trPDF.SelectedNode = nodo
-                            WebBrows.Navigate(nodoCorrente.Name)
+                            WebBrows.Navigate(nodoPrecedente.Name)
                             trContenuto.SelectedNode = Nothing
                             Exit For
                         End If

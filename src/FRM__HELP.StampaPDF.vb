@@ -272,24 +272,24 @@ Partial Public Class FRM__HELP
     End Sub
 
     Public Overridable Sub SaveFilePDF()
-        Dim dtt As DataTable
+        Dim dttCondivisi As DataTable
         Dim singlefile As String
-        Dim stringa As String = ""
-        Dim stringaTemp As String = ""
+        Dim strUtente As String = ""
+        Dim strCondivisi As String = ""
 
         Try
-            dtt = New DataTable
-            dtt.Columns.Add("percorso", GetType(String))
+            dttCondivisi = New DataTable
+            dttCondivisi.Columns.Add("percorso", GetType(String))
             ' The shared list is read again from settings, not from dttFilePDF, because the table
             ' also holds the user's own files.
-            stringaTemp = oMenu.GetSettingBus("BS--HELP", "OPZIONI", ".", "ElencoFilePDFCondivisi", "", " ", "")
-            If stringaTemp.Trim <> "" Then
-                If stringaTemp.Contains("§") Then
-                    For Each singlefile In stringaTemp.Split("§"c)
-                        dtt.Rows.Add(singlefile)
+            strCondivisi = oMenu.GetSettingBus("BS--HELP", "OPZIONI", ".", "ElencoFilePDFCondivisi", "", " ", "")
+            If strCondivisi.Trim <> "" Then
+                If strCondivisi.Contains("§") Then
+                    For Each singlefile In strCondivisi.Split("§"c)
+                        dttCondivisi.Rows.Add(singlefile)
                     Next
                 Else
-                    dtt.Rows.Add(stringaTemp)
+                    dttCondivisi.Rows.Add(strCondivisi)
                 End If
             End If
 
@@ -297,19 +297,19 @@ Partial Public Class FRM__HELP
                 For Each drw As DataRow In dttFilePDF.Rows
                     With drw
                         'se sta già nella lista condivisa, non lo salva tra gli oggetti dell'utente
-                        If stringa = "" Then
+                        If strUtente = "" Then
                             ' Only paths missing from the shared list are stored. E.g. shared
                             ' "A.pdf" and table rows A.pdf, B.pdf, C.pdf give "B.pdf§C.pdf"; when
                             ' every row is shared the value saved is empty.
-                            If dtt.Select("percorso=" & CStrSQL(.Item("percorso").ToString)).Length = 0 Then stringa = .Item("percorso").ToString
+                            If dttCondivisi.Select("percorso=" & CStrSQL(.Item("percorso").ToString)).Length = 0 Then strUtente = .Item("percorso").ToString
                         Else
-                            If dtt.Select("percorso=" & CStrSQL(.Item("percorso").ToString)).Length = 0 Then stringa &= "§" & .Item("percorso").ToString
+                            If dttCondivisi.Select("percorso=" & CStrSQL(.Item("percorso").ToString)).Length = 0 Then strUtente &= "§" & .Item("percorso").ToString
                         End If
                     End With
 
                 Next
             End If
-            oMenu.SaveSettingBus("BS--HELP", "RECENT", "FilePDF", oApp.User.Nome, stringa, " ", "...", "...", "...")
+            oMenu.SaveSettingBus("BS--HELP", "RECENT", "FilePDF", oApp.User.Nome, strUtente, " ", "...", "...", "...")
         Catch Err As Exception
             Dim strMsgErr As String = GestError(Err, Me, "", oApp.InfoError, oApp.ErrorLogFile, True)
         End Try
